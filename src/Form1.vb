@@ -249,7 +249,7 @@ Public Class Form1
                     tmp1 = Trim(sAry2(0))
                     tmp2 = Trim(sAry2(1))
                     tmp3 = Trim(sAry2(2))
-                    tmp4 = sAry2(3) + ":" + sAry2(4)
+                    tmp4 = String.Join(":", sAry2, 3, sAry2.Length - 3)
                     ' The combo text keeps the raw first field with two leading spaces; the ID is
                     ' trimmed again wherever it is read back.
                     ComboBox1.Items.Add("  " + sAry2(0))

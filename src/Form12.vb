@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.File
 Imports System.IO.StreamReader
 Imports System.IO.StreamWriter
 Imports System.Text

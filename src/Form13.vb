@@ -60,7 +60,7 @@ Public Class Form13
     Private Sub read_text_sub_2()
         TextBox1.Clear()
         Using reader As New StreamReader(fileName, System.Text.Encoding.Default)
-            Dim sb As New System.Text.StringBuilder(New System.IO.FileInfo(fileName).Length)
+            Dim sb As New System.Text.StringBuilder(CInt(New System.IO.FileInfo(fileName).Length))
             Do While reader.Peek() <> -1
                 sb.Append(reader.ReadLine & vbNewLine)
             Loop

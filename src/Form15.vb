@@ -7,6 +7,7 @@ Imports System.IO
 ''' </summary>
 Public Class Form15
     Dim WebBrowser1_DocumentCompleted_flag As Integer
+    Dim hwindow As Integer
     Dim myUrl As System.Uri
     Dim QSO_callsign, QSO_Year, QSO_Month, QSO_Day, QSO_Time, QSO_Band, QSO_Mode, RSTSent, QSO_Comment As String
     Dim QSO_callsign_, QSO_Year_, QSO_Month_, QSO_Day_, QSO_Time_, QSO_Band_, QSO_Mode_, RSTSent_, QSO_Comment_ As String
@@ -95,7 +96,7 @@ Public Class Form15
                     ' The last field is a path with a drive colon, so parts 3 and 4 are joined
                     ' again. For example, "id:pw:x:C:\dir" gives "C" and "\dir", rejoined as
                     ' "C:\dir". A line with fewer than five parts throws.
-                    tmp4 = ary(3) & ":" & ary(4)
+                    tmp4 = String.Join(":", ary, 3, ary.Length - 3)
                     ComboBox1.Items.Add("  " & ary(0))
                     login_ID_kazu = login_ID_kazu + 1
                     ' The login arrays are 1-based and index 0 is unused. ComboBox index i maps to

@@ -197,7 +197,7 @@ Public Class Form22
                 ' Names under 7 characters are padded with "_" to 7, e.g. "JA1AB" gives "JA1AB__".
                 ' Names of 7 or more fall to the next branch and are kept as they are.
                 If Len(tmp3) < 7 Then
-                    jpg_name_ato = Left(tmp3 & "______", 7)
+                    jpg_name_ato = Strings.Left(tmp3 & "______", 7)
                     jpg_6_keta_miman_kazu = jpg_6_keta_miman_kazu + 1
 
                     tmp = tmp1 & "," & tmp2 & "," & jpg_name_ato
@@ -229,11 +229,11 @@ Public Class Form22
         Label9.Text = "調　査　終　了"
 
         ' Right-aligns each count in 6 characters, e.g. 42 gives "    42".
-        Label10.Text = Right("      " & jpg_org_foldar_jpg_kazu.ToString, 6)
-        Label5.Text = Right("      " & jpg_6_keta_miman_kazu.ToString, 6)
-        Label12.Text = Right("      " & jpg_6_keta_over_kazu.ToString, 6)
-        Label14.Text = Right("      " & jpg_slash_ari_kazu.ToString, 6)
-        Label7.Text = Right("      " & jpg_need_copy_kazu.ToString, 6)
+        Label10.Text = Strings.Right("      " & jpg_org_foldar_jpg_kazu.ToString, 6)
+        Label5.Text = Strings.Right("      " & jpg_6_keta_miman_kazu.ToString, 6)
+        Label12.Text = Strings.Right("      " & jpg_6_keta_over_kazu.ToString, 6)
+        Label14.Text = Strings.Right("      " & jpg_slash_ari_kazu.ToString, 6)
+        Label7.Text = Strings.Right("      " & jpg_need_copy_kazu.ToString, 6)
 
     End Sub
 

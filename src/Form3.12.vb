@@ -133,7 +133,7 @@ Partial Public Class Form3
 
                                 ' Selector lines carry the year in characters 1-4 and the month in
                                 ' 6-7, with one separator at position 5.
-                                set_yyyy = Left(ttmp, 4)
+                                set_yyyy = Strings.Left(ttmp, 4)
                                 set_mm = Mid(ttmp, 6, 2)
 
                                 Dim szWork() As String = {","}

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.File
 Imports Microsoft.VisualBasic
 Imports System.Runtime.InteropServices
 Imports System.Text 'Encodingを指定
@@ -127,7 +126,7 @@ Partial Public Class Form3
                     buf = Convert.ToString(j)
                     ' Pads the month to two digits, so 6 becomes "06" and 12 stays "12". The key
                     ' then matches the "yyyy_MM" form built from the downloaded page.
-                    buf = Right("0" & buf, 2)
+                    buf = Strings.Right("0" & buf, 2)
                     year_month_ary(fp, 0) = Convert.ToString(i) & "_" & buf
                     year_month_ary(fp, 1) = "0"
                     year_month_ary(fp, 2) = "0"

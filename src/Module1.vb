@@ -611,12 +611,6 @@ Module Module1
     End Structure
 
 
-    ''' <summary>
-    ''' Returns IntPtr.Zero when no window matches.
-    ''' </summary>
-    <DllImport("user32.dll", EntryPoint:="FindWindow")>
-    Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
-    End Function
 
     Public MyCallsign, MyCallsign_, Password As String
     Public MyCallsign_1st As String
