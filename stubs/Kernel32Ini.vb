@@ -81,7 +81,8 @@ Module Kernel32Ini
             End While
             lines.Insert(last + 1, lpKeyName & "=" & lpString)
         End If
-        File.WriteAllLines(lpFileName, lines, System.Text.Encoding.Default)
+        ' Written without a byte order mark, as Windows writes an ini file.
+        File.WriteAllBytes(lpFileName, System.Text.Encoding.Default.GetBytes(String.Join(vbCrLf, lines) & vbCrLf))
         Return 1
     End Function
 End Module
