@@ -77,26 +77,15 @@ Module Module1
     ''' <summary>
     ''' Declare without Ansi or Unicode passes strings as ANSI, in the system code page.
     ''' </summary>
-    Declare Function MakeIndex Lib "Hamlog50.dll" Alias "MakeIndex" (ByVal s As String, ByVal k As String, ByVal i As String) As Integer
-    Declare Function dbf_open Lib "Hamlog50.dll" Alias "dbf_open" (ByVal s As String, ByRef d As TDBFh) As Integer
     Public Rno As Integer  'record no buffer for THW_read
     Public success As Integer
     Public datastring As String
-    Declare Sub dbf_close Lib "Hamlog50.dll" Alias "dbf_close" (ByRef d As TDBFh)
-    Declare Function dbf_rcount Lib "Hamlog50.dll" Alias "dbf_rcount" (ByRef d As TDBFh) As Integer
     Public index As Integer
     ''' <summary>
     ''' A Boolean return in Declare is marshaled as a 4-byte Win32 BOOL.
     ''' </summary>
-    Declare Function SetDbsShare Lib "Hamlog50.dll" Alias "SetDbsShare" (ByVal i As Integer) As Boolean
     Public THindx As TIDXh
     Public thlog As TThLog
-    Declare Function InitHamlogDLL Lib "THW2VBNET.dll" () As Integer
-    Declare Sub DoneHamlogDLL Lib "THW2VBNET.dll" Alias "DoneHamlogDLL" ()
-    Declare Function HamlogOpen Lib "THW2VBNET.dll" Alias "HamlogOpen" (ByVal handle As Integer, <MarshalAs(UnmanagedType.LPStr)> ByVal f As String, ByVal v As Integer) As Integer
-    Declare Sub HamlogClose Lib "THW2VBNET.dll" Alias "HamlogClose" (ByVal handle As Integer, ByVal i As Integer)
-    Declare Function THW_update Lib "THW2VBNET.dll" Alias "THW_update" (ByVal handle1 As Integer, ByVal handle2 As Integer, ByVal r As Integer, ByVal p As Integer, ByRef m As Integer) As Integer
-    Declare Function THW_read Lib "THW2VBNET.dll" Alias "THW_read" (ByVal handle As Integer, ByVal n As Integer, ByVal i As Integer) As Integer
     Declare Function THW_append Lib "THW2VBNET.dll" Alias "THW_append" (ByVal handle As Integer, ByVal n As Integer, ByRef i As Integer) As Integer
     Declare Function THW_skip Lib "THW2VBNET.dll" Alias "THW_skip" (ByVal handle As Integer, ByVal n As Integer, ByVal i As Integer) As Integer
     Declare Function THW_seek Lib "THW2VBNET.dll" Alias "THW_seek" (ByVal handle As Integer, <MarshalAs(UnmanagedType.LPStr)> ByVal s As String, ByVal i As Integer) As Integer
@@ -120,20 +109,13 @@ Module Module1
     Public DataTbl(17) As String
     Public u_DataTbl(17) As String
 
-    Declare Function idx_open Lib "Hamlog50.dll" Alias "idx_open" (ByVal s As String, ByRef p As TIDXh) As Integer
-    Declare Sub idx_close Lib "Hamlog50.dll" Alias "idx_close" (ByRef p As TIDXh)
-    Declare Function idx_search Lib "Hamlog50.dll" Alias "idx_search" (ByRef p As TIDXh, ByVal s As String, ByVal l As Integer) As Integer
-    Declare Function idx_next Lib "Hamlog50.dll" Alias "idx_next" (ByRef p As TIDXh) As Integer
     ''' <summary>
     ''' The StringBuilder is marshaled with its capacity as the buffer size. buffersize must not
     ''' exceed that capacity (readbuffer holds 1000).
     ''' </summary>
-    Public Declare Function THWVB_ReadBuffer Lib "THW2VBNET.dll" (<MarshalAs(UnmanagedType.LPStr)> ByVal s As StringBuilder, ByVal buffersize As Integer, ByVal handle As Integer, ByVal index As Integer) As Integer
     ''' <summary>
     ''' i is 16-bit on the native side.
     ''' </summary>
-    Public Declare Function THWVB_SetBuffer Lib "THW2VBNET.dll" (ByVal handle As Integer, <MarshalAs(UnmanagedType.LPStr)> ByVal s As String, ByVal i As Short) As Integer
-    Public Declare Function THWVB_CopyBuffer Lib "THW2VBNET.dll" (ByVal handle_dst As Integer, ByVal handle_src As Integer) As Integer
     ''' <summary>
     ''' These numbers are fixed once, when the module is first used. The added offsets, not later
     ''' FreeFile calls, keep them distinct.

@@ -43,6 +43,15 @@ Public Module Ui
     End Function
 
     ''' <summary>
+    ''' A program folder as Form6 leaves it: eQSL2Thw.ini, and the account id with its log hdb.
+    ''' </summary>
+    Public Sub Register(ByVal dir As String, ByVal id As String, ByVal hdb As String)
+        File.WriteAllLines(Path.Combine(dir, "eQSL2Thw.ini"), {"[Config]", "ver=2.03", "LogIn_URL=https://www.eqsl.cc/qslcard/login.cfm", "Allowable_range_of_time_error=15"})
+        File.WriteAllLines(Path.Combine(dir, "LogIn_ID_1.ini"), {id & ":secret:no_use:" & hdb})
+        File.WriteAllLines(Path.Combine(dir, "LogIn_ID_2.ini"), {""})
+    End Sub
+
+    ''' <summary>
     ''' Opens error_log.txt as Form1_Load does, for code run without Form1.
     ''' </summary>
     Public Sub OpenLog()
