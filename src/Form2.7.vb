@@ -167,20 +167,8 @@ Partial Public Class Form2
             Dim ts1 As TimeSpan = dt2 - dt1
             PrintLine(fileNo30, "               dt2 - dt1 = ts1 : " & ts1.ToString & "   :  時間差")
             PrintLine(fileNo40, "               dt2 - dt1 = ts1 : " & ts1.ToString & "   :  時間差")
-            ' TimeSpan.ToString gives "d.hh:mm:ss" when the gap is a day or more and "hh:mm:ss"
-            ' otherwise, so the dot picks the parse. fp0 is the gap in whole minutes, for example
-            ' "1.02:05:00" gives 1*1440 + 2*60 + 5 = 1565. Seconds are always zero here.
-            If InStr(ts1.ToString, ".") > 0 Then
-                Dim strs3 As String() = {"."}
-                Dim arstr3 As String() = ts1.ToString.Split(strs3, StringSplitOptions.None)
-                Dim strs3_2 As String() = {":"}
-                Dim arstr3_2 As String() = arstr3(1).Split(strs3_2, StringSplitOptions.None)
-                fp0 = (Val(arstr3(0)) * 24 * 60) + (Val(arstr3_2(0)) * 60) + Val(arstr3_2(1))
-            Else
-                Dim strs3 As String() = {":"}
-                Dim arstr3 As String() = ts1.ToString.Split(strs3, StringSplitOptions.None)
-                fp0 = (Val(arstr3(0)) * 60) + Val(arstr3(1))
-            End If
+            ' fp0 is the gap in whole minutes, signed: archive time minus Hamlog time.
+            fp0 = ts1.TotalMinutes
             bbuf = ttmp1
             jikannsa1 = Math.Abs(fp0)
             PrintLine(fileNo30, "               時間差絶対値 jikannsa1 : " & jikannsa1.ToString)
@@ -215,9 +203,9 @@ Partial Public Class Form2
                 buf3 = "   "
                 buf4 = "   " & ttmp
                 ' The third character of column 6 is looked up in column 0 of the mark table. On a
-                ' hit, the first two characters plus the table's column 2 form the new mark. If
-                ' its third character differs, the record is counted as needing an update and the
-                ' loop ends.
+                ' hit, the first two characters plus the table's column 2 form the new mark, and
+                ' the loop ends. If its third character differs, the record is counted as needing
+                ' an update.
                 For i As Integer = 1 To QSL_Rcvd_Mark_csv_rec
                     buf1 = Trim(Hamlog_tmp1_ary_6(ffpp))
                     ' Padding with spaces makes Mid return a single character even when the field
@@ -232,8 +220,8 @@ Partial Public Class Form2
                         If buf1 <> Mid(buf4 + "   ", 3, 1) Then
                             need_update_hdb_csv2_rec = need_update_hdb_csv2_rec + 1
                             need_update_hdb_flag = 1
-                            Exit For
                         End If
+                        Exit For
                     End If
                 Next
                 ' Fields 0 to 3, then CFM, then the new mark. Every match goes to fileNo2, and

@@ -290,13 +290,13 @@ Partial Public Class Form2
             End If
 
             PrintLine(fileNo30, "            Button8_15")
-            If System.IO.File.Exists(strPath_set & login_ID_ & "\Archive\need_update_hdb2.csv") Then
-                Original_img_filename = strPath_set & login_ID_ & "\Archive\need_update_hdb2.csv"
+            If System.IO.File.Exists(strPath_set & login_ID_ & "\need_update_hdb2.csv") Then
+                Original_img_filename = strPath_set & login_ID_ & "\need_update_hdb2.csv"
                 backup_img_filename = strPath_set & login_ID_ & "\old\" & buf3 & "\need_update_hdb2.csv"
 
                 System.IO.File.Copy(Original_img_filename, backup_img_filename, True)
 
-                Dim fi2 As New System.IO.FileInfo(strPath_set & login_ID_ & "\Archive\need_update_hdb2.csv")
+                Dim fi2 As New System.IO.FileInfo(strPath_set & login_ID_ & "\need_update_hdb2.csv")
                 fi2.Delete()
             End If
 

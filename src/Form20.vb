@@ -20,9 +20,9 @@ Public Class Form20
         End If
 
         '-------------------------------------------
-        fileName = strPath_set & "\Match_result.log"
+        fileName = strPath & "Match_result.log"
         Me.Text = " " & fileName & "   Form20"
-        ' Match_result.log must exist under strPath_set, because read_text_sub_2 opens it without
+        ' Match_result.log must exist under strPath, where Form2 writes it, because read_text_sub_2 opens it without
         ' checking.
         read_text_sub_2()
 

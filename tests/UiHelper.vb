@@ -6,28 +6,43 @@ Imports System.Threading
 ''' Runs form code on its own UI thread and answers the modal forms and message boxes it opens.
 ''' </summary>
 Public Module Ui
-    Private ReadOnly handlers As New List(Of Func(Of Form, Boolean))
+    ''' <summary>
+    ''' Each entry: which form it waits for, what to do with it, and whether it stays for the next.
+    ''' </summary>
+    Private ReadOnly handlers As New List(Of Tuple(Of Func(Of Form, Boolean), Action(Of Form), Boolean))
+    Private ReadOnly tickers As New List(Of System.Windows.Forms.Timer)
 
     ''' <summary>
-    ''' Runs body on a new STA thread, with a fresh program folder as strPath and error_log.txt open
-    ''' as the program keeps it; returns the folder.
+    ''' A timer does not tick again while its own Tick runs, so each answer hands the watch on to a new one.
+    ''' </summary>
+    Private Sub StartTicker()
+        Dim ticker As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler ticker.Tick, AddressOf OnTick
+        tickers.Add(ticker)
+        ticker.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Runs body on a new STA thread with folder as the program folder (strPath).
     ''' </summary>
     Public Sub Run(ByVal folder As String, ByVal body As Action)
         Dim failure As Exception = Nothing
         Dim t As New Thread(Sub()
                                 Try
                                     strPath = folder & "\"
-                                    AddHandler Application.Idle, AddressOf OnIdle
+                                    StartTicker()
                                     body()
                                 Catch ex As Exception
                                     failure = ex
                                 Finally
-                                    RemoveHandler Application.Idle, AddressOf OnIdle
+                                    For Each tm In tickers
+                                        tm.Dispose()
+                                    Next
+                                    tickers.Clear()
                                     handlers.Clear()
                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
                                         f.Dispose()
                                     Next
-                                    FileClose()
                                 End Try
                             End Sub)
         t.SetApartmentState(ApartmentState.STA)
@@ -62,41 +77,41 @@ Public Module Ui
     ''' The next time a form of type T is shown (modal or not), action runs on it once.
     ''' </summary>
     Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
-        handlers.Add(Function(f As Form)
-                         If TypeOf f Is T AndAlso f.Visible Then
-                             action(CType(f, T))
-                             Return True
-                         End If
-                         Return False
-                     End Function)
+        handlers.Add(Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form), Boolean)(
+                     Function(f) TypeOf f Is T AndAlso f.Visible, Sub(f) action(CType(f, T)), False))
     End Sub
 
     ''' <summary>
     ''' Every message box is answered with result; its text is added to texts.
     ''' </summary>
     Public Sub AnswerMessageBoxes(ByVal result As DialogResult, ByVal texts As List(Of String))
-        handlers.Add(Function(f As Form)
-                         If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible AndAlso f.Tag Is Nothing Then
-                             f.Tag = "answered"
-                             texts.Add(MessageText(f))
-                             f.DialogResult = result
-                             f.Close()
-                         End If
-                         Return False
-                     End Function)
+        handlers.Add(Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form), Boolean)(
+                     Function(f) f.GetType.Name = "MessageBoxForm" AndAlso f.Visible AndAlso f.Tag Is Nothing,
+                     Sub(f)
+                         f.Tag = "answered"
+                         Dim fi = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                         texts.Add(If(fi Is Nothing, f.Text, CStr(fi.GetValue(f))))
+                         f.DialogResult = result
+                         f.Close()
+                     End Sub, True))
     End Sub
 
-    Private Function MessageText(ByVal f As Form) As String
-        Dim fi = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        If fi IsNot Nothing Then Return CStr(fi.GetValue(f))
-        Return f.Text
-    End Function
-
-    Private Sub OnIdle(ByVal sender As Object, ByVal e As EventArgs)
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            For Each h In handlers.ToList
-                If h(f) Then handlers.Remove(h)
-            Next
+    ''' <summary>
+    ''' Runs on the UI thread, also inside modal loops; a one-time entry is removed before it runs.
+    ''' </summary>
+    Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs)
+        ' Only the form on top (the last one shown) is answered, so a form whose Load is still
+        ' showing a message box is not taken yet.
+        Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+        If top Is Nothing Then Exit Sub
+        For Each h In handlers.ToList
+            If handlers.Contains(h) AndAlso h.Item1.Invoke(top) Then
+                If Not h.Item3 Then handlers.Remove(h)
+                CType(sender, System.Windows.Forms.Timer).Stop()
+                StartTicker()
+                h.Item2.Invoke(top)
+                Exit Sub
+            End If
         Next
     End Sub
 End Module

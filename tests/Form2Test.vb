@@ -1,0 +1,47 @@
+Public Class Form2Test
+    Private Const Log As String =
+        "W1AW	23/08/06	15:10J	599	599	14.074	FT8	291	FN31	J -	Hiram	CT				K" & vbLf &
+        "K1ABC	23/08/07	21:00J	-10	-12	7.074	FT8	291	FN42	J -	Bob	MA				K" & vbLf &
+        "K2XYZ	23/08/08	12:00U	-10	-12	14.074	FT8	291	FN20	J -	Joe	NJ				K" & vbLf
+
+    <Fact>
+    Public Sub MatchUpdatesTheLogWithinTheToleranceAndListsTheOthersAsNG()
+        Dim dir As String = NewFolder()
+        Dim hdb As String = Path.Combine(dir, "Hamlog.hdb")
+        File.WriteAllText(hdb, Log)
+        File.WriteAllText(Path.Combine(dir, "Hamlog.mst"), "")
+        Register(dir, "JA1TEST", hdb)
+        Directory.CreateDirectory(Path.Combine(dir, "JA1TEST", "Archive"))
+        File.WriteAllLines(Path.Combine(dir, "JA1TEST", "Archive", "JA1TEST_Archive.csv"), {
+            "     1,W1AW,2023-08-06,06:10,20M,FT8,United States,-10,,Y,,,",
+            "     2,K1ABC,2023-08-07,12:40,40M,FT8,United States,-10,,Y,,,",
+            "     3,K2XYZ,2023-08-08,10:15,20M,FT8,United States,-10,,Y,,,"})
+        File.WriteAllLines(Path.Combine(dir, "JA1TEST", "Archive", "Archive_Selector.csv"), {"2023_08,3,3"})
+        File.WriteAllLines(Path.Combine(dir, "QSL_Rcvd_Mark.csv"), {"Old,CFM,New", "-,CFM,E"})
+        Dim texts As New List(Of String)
+        Ui.Run(dir, Sub()
+                        AnswerMessageBoxes(DialogResult.Yes, texts)
+                        WhenShown(Of Form2)(Sub(f2)
+                                                f2.Button12.PerformClick()
+                                                f2.Button14.PerformClick()
+                                                f2.Button8.PerformClick()
+                                                f2.BackToolStripMenuItem.PerformClick()
+                                            End Sub)
+                        Dim f1 = Global.eQSL2Thw.My.MyProject.Forms.Form1
+                        f1.Show()
+                        f1.Button5.PerformClick()
+                        f1.ExitToolStripMenuItem.PerformClick()
+                    End Sub)
+        Dim id As String = Path.Combine(dir, "JA1TEST")
+        Dim ok = File.ReadAllLines(Path.Combine(id, "Match_OK_hdb2.csv"))
+        Assert.Equal(2, ok.Length)
+        Assert.StartsWith("1,W1AW_20M_FT8,", ok(1).Trim)
+        Dim ng = File.ReadAllText(Path.Combine(id, "Match_NG_Archive2.csv"))
+        Assert.Contains("K1ABC_40M_FT8", ng)
+        Assert.Contains("K2XYZ_20M_FT8", ng)
+        Dim records = File.ReadAllLines(hdb)
+        Assert.Equal("J E", records(0).Split(ControlChars.Tab)(9))
+        Assert.Equal("J -", records(1).Split(ControlChars.Tab)(9))
+        Assert.Single(Directory.GetFiles(Path.Combine(id, "Backup")))
+    End Sub
+End Class
