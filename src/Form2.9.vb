@@ -98,9 +98,9 @@ Partial Public Class Form2
                 Application.DoEvents()
             End Using
             If System.IO.File.Exists(strPath & "QSL_Rcvd_Mark.csv") Then
-                QSLrcvdMarkToolStripMenuItem.Enabled = True
+                EditQSLRcvdMarkcsvToolStripMenuItem.Enabled = True
             Else
-                QSLrcvdMarkToolStripMenuItem.Enabled = False
+                EditQSLRcvdMarkcsvToolStripMenuItem.Enabled = False
             End If
 
             QSLrcvdMarkToolStripMenuItem.Enabled = True
