@@ -261,7 +261,7 @@ Public Class Form1
                     login_hamlogpath_ary(login_ID_kazu) = Trim(tmp4)
 
                     tmp1 = login_hamlogpath_ary(login_ID_kazu)
-                    Dim p As String() = Split(tmp1, "\")                 '区切り文字を指定する
+                    Dim p As String() = Split(tmp1.Replace("/", "\"), "\")                 '区切り文字を指定する
                     fp = p.GetUpperBound(0)
                     tmp2 = p(fp)
                     ' The path without its file name: "C:\Hamlog\Hamlog.hdb" gives "C:\Hamlog\".

@@ -167,7 +167,7 @@ Public Class Form22
                 jpg_org_foldar_jpg_kazu = jpg_org_foldar_jpg_kazu + 1
                 buf1 = Replace(foldar_jpg_name, jpg_org_foldar, "")
 
-                Dim pathAry As String() = Split(foldar_jpg_name, "\")
+                Dim pathAry As String() = Split(foldar_jpg_name.Replace("/", "\"), "\")
                 fp = pathAry.GetUpperBound(0)
                 tmp0 = pathAry(fp)
 
@@ -210,7 +210,7 @@ Public Class Form22
 
                 End If
 
-                If (IO.File.Exists(jpg_add_space_foldar & jpg_name_ato)) Then
+                If (IO.File.Exists(jpg_add_space_foldar & jpg_name_ato & ".jpg")) Then
                     tmp4 = "Y"
                 Else
                     tmp4 = "N"
@@ -271,7 +271,7 @@ Public Class Form22
                     If buf3 = "N" Then
 
                         tmp1 = strPath_set & login_ID_ & "\jpg\" & buf1 & buf0
-                        tmp2 = folderPath_thw & "\" & buf2 & ".jpg"
+                        tmp2 = jpg_add_space_foldar & buf2 & ".jpg"
                         ' Overwrites a file of the same name in the target folder.
                         File.Copy(tmp1, tmp2, True)
 

@@ -206,7 +206,7 @@ Public Class Form29
             Dim copyFrom As String = old_jpg_name
             Dim copyTo As String = new_jpg_name
             ' The copy is made under the new name before the old file is deleted, so a failing
-            ' copy throws before the old file is removed.
+            ' copy throws before the old file is removed. A name that stays the same is kept.
             If System.IO.File.Exists(copyFrom) Then
                 If Not System.IO.File.Exists(copyTo) Then
                     System.IO.File.Copy(copyFrom, copyTo)
@@ -214,7 +214,7 @@ Public Class Form29
                     fpp2 = fpp2 + 1
                 End If
                 Dim filePath As String = old_jpg_name
-                If System.IO.File.Exists(filePath) Then
+                If System.IO.File.Exists(filePath) And copyFrom <> copyTo Then
                     Dim fi As New System.IO.FileInfo(filePath)
                     fi.Delete()
                 End If

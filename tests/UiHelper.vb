@@ -74,6 +74,13 @@ Public Module Ui
     End Sub
 
     ''' <summary>
+    ''' Raises f's Activated as a window manager does when the form gets the focus (Xvfb has none).
+    ''' </summary>
+    Public Sub Activated(ByVal f As Form)
+        GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
     ''' The next time a form of type T is shown (modal or not), action runs on it once.
     ''' </summary>
     Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))

@@ -1,0 +1,74 @@
+Public Class JpgToolsTest
+    Private Shared Function Setup(ByRef jpg As String) As String
+        Dim dir As String = NewFolder()
+        Register(dir, "JA1TEST", Path.Combine(dir, "hamlog", "Hamlog.hdb"))
+        jpg = Path.Combine(dir, "JA1TEST", "jpg")
+        Directory.CreateDirectory(jpg)
+        Return dir
+    End Function
+
+    Private Shared Sub WithForm1(ByVal dir As String, ByVal use As Action(Of Form1))
+        Ui.Run(dir, Sub()
+                        Dim f1 = Global.eQSL2Thw.My.MyProject.Forms.Form1
+                        f1.Show()
+                        use(f1)
+                        f1.ExitToolStripMenuItem.PerformClick()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Form28CopiesOldNamesAsNewAndForm29FixesDashedDates()
+        Dim jpg As String = Nothing
+        Dim dir As String = Setup(jpg)
+        Dim old As String = Path.Combine(dir, "old")
+        Directory.CreateDirectory(old)
+        File.WriteAllText(Path.Combine(old, "W1AW_06Aug2023_0610_70CM_FT8.jpg"), "card1")
+        File.WriteAllLines(Path.Combine(dir, "eQSL2Thw_2.ini"), {"[Config2]", "jpg_old_path=" & old & "\"})
+        File.WriteAllText(Path.Combine(jpg, "K1ABC_2023-08-07_1240_40M_FT8.jpg"), "card2")
+        File.WriteAllText(Path.Combine(jpg, "JA2XYZ_20230902_1115_40M_SSB.jpg"), "card3")
+        WithForm1(dir, Sub(f1)
+                           WhenShown(Of Form28)(Sub(f28)
+                                                    Activated(f28)
+                                                    f28.RenameJPGToolToolStripMenuItem.PerformClick()
+                                                    WhenShown(Of Form29)(Sub(f29)
+                                                                             f29.Button2.PerformClick()
+                                                                             f29.Close()
+                                                                         End Sub)
+                                                    f28.JPGRENAMEToolStripMenuItem.PerformClick()
+                                                    f28.Close()
+                                                End Sub)
+                           f1.JPGREMAMEToolStripMenuItem.PerformClick()
+                       End Sub)
+        Assert.Equal("card1", File.ReadAllText(Path.Combine(jpg, "W1AW_2023_08_06_0610_70CM_FT8.jpg")))
+        Assert.True(File.Exists(Path.Combine(old, "W1AW_06Aug2023_0610_70CM_FT8.jpg")))
+        Assert.Equal("card2", File.ReadAllText(Path.Combine(jpg, "K1ABC_2023_08_07_1240_40M_FT8.jpg")))
+        Assert.False(File.Exists(Path.Combine(jpg, "K1ABC_2023-08-07_1240_40M_FT8.jpg")))
+        ' A name that needs no fix is not lost.
+        Assert.Equal("card3", File.ReadAllText(Path.Combine(jpg, "JA2XYZ_20230902_1115_40M_SSB.jpg")))
+    End Sub
+
+    <Fact>
+    Public Sub Form22SurveysAndCopiesShortCallsToTheChosenFolder()
+        Dim jpg As String = Nothing
+        Dim dir As String = Setup(jpg)
+        Dim target As String = Path.Combine(dir, "album")
+        Directory.CreateDirectory(target)
+        File.AppendAllLines(Path.Combine(dir, "eQSL2Thw.ini"), {"[Config22]", "jpg_add_space_foldar=" & target & "\"})
+        File.WriteAllText(Path.Combine(jpg, "W1AW_2023_08_06_0610_20M_FT8.jpg"), "card1")
+        File.WriteAllText(Path.Combine(jpg, "JA1ABC-1_2023_09_02_1115_40M_SSB.jpg"), "card2")
+        File.WriteAllText(Path.Combine(target, "JA1ABC_1.jpg"), "already there")
+        WithForm1(dir, Sub(f1)
+                           WhenShown(Of Form22)(Sub(f22)
+                                                    f22.Button2.PerformClick()
+                                                    f22.Button3.PerformClick()
+                                                    f22.Close()
+                                                End Sub)
+                           f1.JPGAddspaceToolStripMenuItem.PerformClick()
+                       End Sub)
+        Dim list = File.ReadAllLines(Path.Combine(jpg, "eQSL_jpgh_list.csv"))
+        Assert.Contains("_2023_08_06_0610_20M_FT8.jpg,W1AW,W1AW___,N", list)
+        Assert.Contains("_2023_09_02_1115_40M_SSB.jpg,JA1ABC-1,JA1ABC_1,Y", list)
+        Assert.Equal("card1", File.ReadAllText(Path.Combine(target, "W1AW___.jpg")))
+        Assert.Equal("already there", File.ReadAllText(Path.Combine(target, "JA1ABC_1.jpg")))
+    End Sub
+End Class
