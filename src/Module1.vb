@@ -59,17 +59,6 @@ Module Module1
     Public cc As Integer
     Public sc As Integer
     Public th As TDBFh
-    ''' <summary>
-    ''' CharSet.Auto binds the Unicode entry point on current Windows. The Integer return is an
-    ''' HRESULT.
-    ''' </summary>
-    <DllImport("urlmon.dll", EntryPoint:="URLDownloadToFile", CharSet:=CharSet.Auto)>
-    Public Function URLDownloadToFile(ByVal pCaller As Integer,
-                     ByVal szURL As String,
-                     ByVal szFileName As String,
-                     ByVal dwReserved As Integer,
-                     ByVal lpfnCB As Integer) As Integer
-    End Function
 
 
     'THW DLLとの通信

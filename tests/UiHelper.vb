@@ -74,6 +74,17 @@ Public Module Ui
     End Sub
 
     ''' <summary>
+    ''' Lets the message loop run until done() holds (at most 60 s).
+    ''' </summary>
+    Public Sub WaitFor(ByVal done As Func(Of Boolean))
+        Dim limit As DateTime = DateTime.Now.AddSeconds(60)
+        While Not done() AndAlso DateTime.Now < limit
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>
     ''' Raises f's Activated as a window manager does when the form gets the focus (Xvfb has none).
     ''' </summary>
     Public Sub Activated(ByVal f As Form)
