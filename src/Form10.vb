@@ -60,7 +60,7 @@ Public Class Form10
     End Sub
 
     Private Sub BackToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackToolStripMenuItem.Click
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Form10_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize

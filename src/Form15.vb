@@ -361,7 +361,7 @@ Public Class Form15
         ' time it is shown.
         WebBrowser1_DocumentCompleted_flag = 99
         WebBrowser1.Url = myUrl
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Form15_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize

@@ -69,7 +69,7 @@ Public Class Form16
     Private Sub BackToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BackToolStripMenuItem.Click
         ' The position is saved only from this menu.
         Call save_posi_Form()  'Form16の位置を保存
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub load_posi_Form()

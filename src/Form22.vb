@@ -97,7 +97,7 @@ Public Class Form22
 
     Private Sub BackToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackToolStripMenuItem.Click 'lic 元の画面に戻るを選択
         save_posi_Form()   'form サイズとposiを保存
-        Me.Hide()  ' 　終了
+        Me.Close()  ' 　終了
     End Sub
 
     Private Sub Form22_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -203,7 +203,7 @@ Public Class Form27
         save_posi_Form()
         ' Hiding keeps the instance alive, so Load does not run again on reshow but Activated
         ' does.
-        Me.Hide()
+        Me.Close()
     End Sub
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         ListBox_fp = 1

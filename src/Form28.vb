@@ -692,7 +692,7 @@ Public Class Form28
 
     Private Sub BackToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BackToolStripMenuItem.Click
         save_posi_Form()
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub HELPToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HELPToolStripMenuItem.Click

@@ -95,7 +95,7 @@ Public Class Form29
 
     Private Sub BackToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BackToolStripMenuItem.Click
         save_posi_Form()
-        Me.Hide()
+        Me.Close()
     End Sub
 
 

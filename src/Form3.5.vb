@@ -341,15 +341,15 @@ Partial Public Class Form3
             If .Rows.Count > 0 Then
                 .Columns.Clear()
                 .DataSource = Nothing
-                .DefaultCellStyle = Nothing
-                .RowHeadersDefaultCellStyle = Nothing
+                .DefaultCellStyle = New DataGridView().DefaultCellStyle
+                .RowHeadersDefaultCellStyle = New DataGridView().RowHeadersDefaultCellStyle
                 .RowHeadersVisible = True
                 .RowTemplate.Height = 21
-                .ColumnHeadersDefaultCellStyle = Nothing
+                .ColumnHeadersDefaultCellStyle = New DataGridView().ColumnHeadersDefaultCellStyle
                 .ColumnHeadersVisible = True
                 .ColumnHeadersHeight = 23
                 .TopLeftHeaderCell = Nothing
-                .AlternatingRowsDefaultCellStyle = Nothing
+                .AlternatingRowsDefaultCellStyle = New DataGridView().AlternatingRowsDefaultCellStyle
                 .AdvancedCellBorderStyle.All = DataGridViewAdvancedCellBorderStyle.Single
                 .GridColor = SystemColors.ControlDark
                 .Refresh()

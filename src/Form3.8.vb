@@ -497,8 +497,8 @@ DataGridView2_CellContentClick_NG:
         FileOpen(fileNo30, fileName30, OpenMode.Output)
 
 
-        ' The form is hidden, not closed, so it and its grids keep their state.
-        Me.Hide()
+        ' Closing ends the dialog, and Form1 disposes it.
+        Me.Close()
 
     End Sub
 

@@ -264,7 +264,7 @@ Partial Public Class Form60
 
     Private Sub BackToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BackToolStripMenuItem.Click
         save_posi_Form()
-        Me.Hide()
+        Me.Close()
     End Sub
 
     Private Sub Form60_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

@@ -356,15 +356,15 @@ Public Class Form9
             If .Rows.Count > 0 Then
                 .Columns.Clear()                                    'すべての列の削除 
                 .DataSource = Nothing                               'データソースのクリア 
-                .DefaultCellStyle = Nothing                         'DefaultCellStyle=null
-                .RowHeadersDefaultCellStyle = Nothing               'RowHeadersDefaultCellStyle=null
+                .DefaultCellStyle = New DataGridView().DefaultCellStyle                         'DefaultCellStyle を既定に戻す
+                .RowHeadersDefaultCellStyle = New DataGridView().RowHeadersDefaultCellStyle               'RowHeadersDefaultCellStyle を既定に戻す
                 .RowHeadersVisible = True                           'ﾃﾞｰﾀｸﾞﾘｯﾄﾞの各行の最も左に表示される、行ヘッダーを表示する 
                 .RowTemplate.Height = 21                            'DataGridViewの行の高さ
-                .ColumnHeadersDefaultCellStyle = Nothing            'ColumnHeadersDefaultCellStyle=null
+                .ColumnHeadersDefaultCellStyle = New DataGridView().ColumnHeadersDefaultCellStyle            'ColumnHeadersDefaultCellStyle を既定に戻す
                 .ColumnHeadersVisible = True                        'ﾃﾞｰﾀｸﾞﾘｯﾄﾞの上部に、列名を表示する 
                 .ColumnHeadersHeight = 23                           'DataGridViewの列の高さ
                 .TopLeftHeaderCell = Nothing                        'TopLeftHeaderCell=null
-                .AlternatingRowsDefaultCellStyle = Nothing          'AlternatingRowsDefaultCellStyle=null
+                .AlternatingRowsDefaultCellStyle = New DataGridView().AlternatingRowsDefaultCellStyle          'AlternatingRowsDefaultCellStyle を既定に戻す
                 .AdvancedCellBorderStyle.All = DataGridViewAdvancedCellBorderStyle.Single
                 .GridColor = SystemColors.ControlDark               'データグリッドビューの枠線色
                 .Refresh()                                          'データグリッドビューの再描画

@@ -6,6 +6,7 @@ Public Class EqslServerHelper
     Implements IDisposable
     Public ReadOnly Data As String = NewFolder()
     Private ReadOnly server As eQSLServer.Server
+    Private ReadOnly account As String
 
     ''' <summary>
     ''' accounts: "CALL:password" lines; qsos: ADIF records for the first account's inbox, as
@@ -13,7 +14,22 @@ Public Class EqslServerHelper
     ''' </summary>
     Public Sub New(ByVal accounts As String(), ByVal qsos As IEnumerable(Of String), Optional ByVal geteqslLimit As Integer = 0)
         File.WriteAllLines(Path.Combine(Data, "accounts.txt"), accounts)
-        Dim inbox As String = Path.Combine(Data, accounts(0).Split(":"c)(0))
+        account = accounts(0).Split(":"c)(0)
+        SetInbox(qsos)
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        server = New eQSLServer.Server(port, Data, geteqslLimit)
+        server.Start()
+        Environment.SetEnvironmentVariable("EQSL_URL", "http://127.0.0.1:" & port)
+    End Sub
+
+    ''' <summary>
+    ''' The account's received QSOs, as "CALL,yyyyMMdd,HHmm,BAND,MODE" lines.
+    ''' </summary>
+    Public Sub SetInbox(ByVal qsos As IEnumerable(Of String))
+        Dim inbox As String = Path.Combine(Data, account)
         Directory.CreateDirectory(inbox)
         Dim sb As New Text.StringBuilder("<EOH>" & vbCrLf)
         For Each q In qsos
@@ -24,13 +40,6 @@ Public Class EqslServerHelper
             sb.Append("<COUNTRY:5>Japan <RST_SENT:3>-10 <EOR>" & vbCrLf)
         Next
         File.WriteAllText(Path.Combine(inbox, "inbox.adi"), sb.ToString)
-        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        l.Start()
-        Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
-        l.Stop()
-        server = New eQSLServer.Server(port, Data, geteqslLimit)
-        server.Start()
-        Environment.SetEnvironmentVariable("EQSL_URL", "http://127.0.0.1:" & port)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

@@ -1,0 +1,75 @@
+Public Class ArchiveTest
+    Private Shared ReadOnly FirstQsos As String() = {"W1AW,20230806,0610,20M,FT8", "K1ABC,20230807,1240,40M,FT8", "DL1ABC,20230901,0331,15M,FT8"}
+
+    ''' <summary>
+    ''' Logs in from Form1, opens Archive の処理 (Form21, then Form3), lets Form3 finish its start,
+    ''' runs use on it and leaves with 戻る. Message boxes are answered Yes; their texts go to texts.
+    ''' </summary>
+    Friend Shared Sub WithForm3(ByVal dir As String, ByVal texts As List(Of String), ByVal use As Action(Of Form3))
+        Ui.Run(dir, Sub()
+                        AnswerMessageBoxes(DialogResult.Yes, texts)
+                        Dim f1 = Global.eQSL2Thw.My.MyProject.Forms.Form1
+                        f1.Show()
+                        f1.ComboBox1.SelectedIndex = 0
+                        f1.Button3.PerformClick()
+                        WaitFor(Function() f1.Button1.Enabled)
+                        WhenShown(Of Form21)(Sub(f21) f21.Close())
+                        WhenShown(Of Form3)(Sub(f3)
+                                                WaitFor(Function() f3.HTMLToolStripMenuItem.Enabled)
+                                                use(f3)
+                                                f3.BackToolStripMenuItem.PerformClick()
+                                            End Sub)
+                        f1.Button1.PerformClick()
+                        f1.ExitToolStripMenuItem.PerformClick()
+
+                    End Sub)
+    End Sub
+
+    Friend Shared Function ArchiveRows(ByVal dir As String) As String()
+        Return File.ReadAllLines(Path.Combine(dir, "JA1TEST", "Archive", "JA1TEST_Archive.csv"))
+    End Function
+
+    <Fact>
+    Public Sub FirstRunDownloadsEveryMonthIntoTheArchive()
+        Dim dir As String = NewFolder()
+        Register(dir, "JA1TEST", Path.Combine(dir, "Hamlog.hdb"))
+        Dim texts As New List(Of String)
+        Dim rows As Integer
+        Using New EqslServerHelper({"JA1TEST:secret"}, FirstQsos)
+            WithForm3(dir, texts, Sub(f3)
+                                      ' The first-run question comes from a timer after the start.
+                                      WaitFor(Function() texts.Count > 0 AndAlso f3.Enabled AndAlso f3.DataGridView2.Rows.Count > 1)
+                                      rows = f3.DataGridView2.Rows.Count
+                                  End Sub)
+        End Using
+        Assert.Contains(texts, Function(t) t.Contains("初期処理が必要です"))
+        Dim archive = ArchiveRows(dir)
+        Assert.Equal(3, archive.Length)
+        Assert.Contains("     1,DL1ABC,2023-09-01,03:31,15M,FT8,Japan,-10,,Y,, ,", archive)
+        Assert.Contains(archive, Function(l) l.Contains(",W1AW,2023-08-06,06:10,20M,FT8,"))
+        Assert.Contains("2023_08,2,2", File.ReadAllLines(Path.Combine(dir, "JA1TEST", "Archive", "Archive_Selector.csv")))
+        Assert.True(rows >= 3)
+    End Sub
+
+    <Fact>
+    Public Sub AMonthAddedOnTheServerIsFoundAndFetched()
+        Dim dir As String = NewFolder()
+        Register(dir, "JA1TEST", Path.Combine(dir, "Hamlog.hdb"))
+        Dim texts As New List(Of String)
+        Dim added As String = Nothing
+        Using server As New EqslServerHelper({"JA1TEST:secret"}, FirstQsos)
+            WithForm3(dir, texts, Sub(f3) WaitFor(Function() texts.Count > 0 AndAlso f3.Enabled AndAlso f3.DataGridView2.Rows.Count > 1))
+            server.SetInbox(FirstQsos.Concat({"VK2AAA,20231015,0945,20M,CW"}))
+            WithForm3(dir, texts, Sub(f3)
+                                      added = f3.Label7.Text
+                                      f3.OnlyAddhtmGetToolStripMenuItem1.PerformClick()
+                                  End Sub)
+        End Using
+        Assert.Equal("追 加 あ り", added)
+        Assert.Contains(texts, Function(t) t.Contains("Archive Selector に追加があります"))
+        Dim archive = ArchiveRows(dir)
+        Assert.Equal(4, archive.Length)
+        Assert.Contains(archive, Function(l) l.Contains(",VK2AAA,2023-10-15,09:45,20M,CW,"))
+        Assert.Contains("2023_10,0,1", File.ReadAllLines(Path.Combine(dir, "JA1TEST", "Archive", "new_add_Archive_Selector.csv")))
+    End Sub
+End Class
