@@ -248,11 +248,12 @@ Partial Public Class Form3
                         Application.DoEvents()
                     Loop
                     ' The last card's flags are written after the loop, including after the
-                    ' </TABLE> exit. With no cards at all, the three default flag lines are still
-                    ' written.
-                    sw2.WriteLine(ag_str)
-                    sw2.WriteLine(rc_r_str)
-                    sw2.WriteLine(rc_c_str)
+                    ' </TABLE> exit. A page with no cards writes nothing.
+                    If QSLIDLine_fp > 0 Then
+                        sw2.WriteLine(ag_str)
+                        sw2.WriteLine(rc_r_str)
+                        sw2.WriteLine(rc_c_str)
+                    End If
                     sr2.Close()
                 End Using
             End Using

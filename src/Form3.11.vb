@@ -294,11 +294,12 @@ Partial Public Class Form3
                     Application.DoEvents()
                 End While
 
-                ' If no record was found, these are the only lines written: "AG=", "RC_R=" and
-                ' "RC_C=".
-                sw.WriteLine(ag_str)
-                sw.WriteLine(rc_r_str)
-                sw.WriteLine(rc_c_str)
+                ' The last record's flags; a day with no record writes nothing.
+                If QSLIDLine_fp > 0 Then
+                    sw.WriteLine(ag_str)
+                    sw.WriteLine(rc_r_str)
+                    sw.WriteLine(rc_c_str)
+                End If
 
                 sr1.Close()
 

@@ -308,7 +308,8 @@ Partial Public Class Form3
                     buf3 = year_month_ary_now(i_y_m, 2)
 
                     ' Both the second and third columns take column 2 of year_month_ary_now.
-                    PrintLine(fileNo3, buf1 & "," & buf3 & "," & buf3)
+                    ' Unused slots are left out.
+                    If buf1 <> "" Then PrintLine(fileNo3, buf1 & "," & buf3 & "," & buf3)
 
                 Next i_y_m
 

@@ -111,12 +111,12 @@ Partial Public Class Form3
                 s = Split(ttmp, ",")
                 tmp1 = Trim(s(0))
                 ListBox1.Items.Add(s(0) + "," + s(1))
-                ' Val gives 0 for a non-numeric first field, so the row index becomes -1 and the
-                ' grid access throws.
+                ' Record No=n is grid row n, below the header-text row 0. Val gives 0 for a
+                ' non-numeric first field, so that line paints the header row.
                 rowNo = Val(tmp1)
                 fp = rowNo
                 For i As Integer = 0 To 12
-                    DataGridView2.Item(i, rowNo - 1).Style.BackColor = Color.Yellow
+                    DataGridView2.Item(i, rowNo).Style.BackColor = Color.Yellow
                 Next
                 Application.DoEvents()
             End While

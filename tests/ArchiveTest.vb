@@ -72,4 +72,25 @@ Public Class ArchiveTest
         Assert.Contains(archive, Function(l) l.Contains(",VK2AAA,2023-10-15,09:45,20M,CW,"))
         Assert.Contains("2023_10,0,1", File.ReadAllLines(Path.Combine(dir, "JA1TEST", "Archive", "new_add_Archive_Selector.csv")))
     End Sub
+    <Fact>
+    Public Sub AMonthOverTwoThousandIsFetchedDayByDay()
+        Dim dir As String = NewFolder()
+        Register(dir, "JA1TEST", Path.Combine(dir, "Hamlog.hdb"))
+        ' 2001 cards in August on days 1, 3, 5 ... 19 (the even days are empty), one in September.
+        Dim qsos As New List(Of String)
+        For n As Integer = 0 To 2000
+            qsos.Add("K" & n & "AB,202308" & (1 + 2 * (n Mod 10)).ToString("00") & "," & (n \ 10 \ 60).ToString("00") & (n \ 10 Mod 60).ToString("00") & ",20M,FT8")
+        Next
+        qsos.Add("DL1ABC,20230901,0331,15M,FT8")
+        Dim texts As New List(Of String)
+        Using New EqslServerHelper({"JA1TEST:secret"}, qsos)
+            WithForm3(dir, texts, Sub(f3) WaitFor(Function() texts.Count > 0 AndAlso f3.Enabled AndAlso f3.DataGridView2.Rows.Count > 1))
+        End Using
+        Assert.True(File.Exists(Path.Combine(dir, "JA1TEST", "htm", "2023_08_19.htm")))
+        Assert.False(File.Exists(Path.Combine(dir, "JA1TEST", "htm", "2023_08.htm")))
+        Dim archive = ArchiveRows(dir)
+        Assert.Equal(2002, archive.Length)
+        Assert.Contains(archive, Function(l) l.EndsWith(",K2000AB,2023-08-01,03:20,20M,FT8,Japan,-10,,Y,, ,"))
+        Assert.Contains(archive, Function(l) l.EndsWith(",K1999AB,2023-08-19,03:19,20M,FT8,Japan,-10,,Y,, ,"))
+    End Sub
 End Class
