@@ -57,19 +57,26 @@ Public Class ArchiveTest
         Register(dir, "JA1TEST", Path.Combine(dir, "Hamlog.hdb"))
         Dim texts As New List(Of String)
         Dim added As String = Nothing
+        Dim painted As Color() = Nothing
         Using server As New EqslServerHelper({"JA1TEST:secret"}, FirstQsos)
             WithForm3(dir, texts, Sub(f3) WaitFor(Function() texts.Count > 0 AndAlso f3.Enabled AndAlso f3.DataGridView2.Rows.Count > 1))
             server.SetInbox(FirstQsos.Concat({"VK2AAA,20231015,0945,20M,CW"}))
             WithForm3(dir, texts, Sub(f3)
                                       added = f3.Label7.Text
                                       f3.OnlyAddhtmGetToolStripMenuItem1.PerformClick()
+                                      painted = {f3.DataGridView2.Item(1, 0).Style.BackColor, f3.DataGridView2.Item(1, 1).Style.BackColor}
                                   End Sub)
         End Using
         Assert.Equal("追 加 あ り", added)
         Assert.Contains(texts, Function(t) t.Contains("Archive Selector に追加があります"))
         Dim archive = ArchiveRows(dir)
         Assert.Equal(4, archive.Length)
-        Assert.Contains(archive, Function(l) l.Contains(",VK2AAA,2023-10-15,09:45,20M,CW,"))
+        Assert.Contains("     1,VK2AAA,2023-10-15,09:45,20M,CW,Japan,-10,,Y,, ,", archive)
+        ' The added record No 1 is painted on its own grid row, below the header-text row 0.
+        Assert.NotEqual(Color.Yellow, painted(0))
+        Assert.Equal(Color.Yellow, painted(1))
+        ' 戻る backs the Archive folder up.
+        Assert.True(File.Exists(Path.Combine(dir, "JA1TEST", "Archive_backup", "JA1TEST_Archive.csv")))
         Assert.Contains("2023_10,0,1", File.ReadAllLines(Path.Combine(dir, "JA1TEST", "Archive", "new_add_Archive_Selector.csv")))
     End Sub
     <Fact>
