@@ -46,7 +46,7 @@ Public Class Form10
         ListView1.LargeImageList = ImageList1
         For i As Integer = 0 To fileNames.Length - 1
             '縮小画像を作成する
-            Dim img As Image = Image.FromFile(fileNames(i))
+            Dim img As Image = Image.FromFile(fileNames(i).Replace("\", "/"))
             Dim thm As Image = createThumbnail(img, imgWidth, imgHeight)
             'ListViewのイメージリストに追加する
             ImageList1.Images.Add(thm)

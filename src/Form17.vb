@@ -290,7 +290,7 @@ Public Class Form17
 
             With PictureBox1
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = Image.FromFile(disp_jpg_name_new)
+                .Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
             End With
         End If
 
@@ -559,7 +559,7 @@ Public Class Form17
 
             With PictureBox1
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = Image.FromFile(disp_jpg_name_new)
+                .Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
             End With
 
 

@@ -159,8 +159,8 @@ Public Class Form27
     Private Sub Get_jpg_size_sub()
         tmp = jpg_filename
         ' The width must be known before the scale is computed.
-        ImgWidth = System.Drawing.Image.FromFile(tmp).Width
-        ImgHeight = System.Drawing.Image.FromFile(tmp).Height
+        ImgWidth = System.Drawing.Image.FromFile(tmp.Replace("\", "/")).Width
+        ImgHeight = System.Drawing.Image.FromFile(tmp.Replace("\", "/")).Height
     End Sub
     Private Sub load_posi_Form()
         Dim TextFileName As String

@@ -635,13 +635,13 @@ Public Class Form28
     ''ｊｐｇ画像サイズの取得
     Private Sub Get_jpg_size_sub_1()
         tmp = jpg_filename
-        ImgWidth = System.Drawing.Image.FromFile(tmp).Width
-        ImgHeight = System.Drawing.Image.FromFile(tmp).Height
+        ImgWidth = System.Drawing.Image.FromFile(tmp.Replace("\", "/")).Width
+        ImgHeight = System.Drawing.Image.FromFile(tmp.Replace("\", "/")).Height
     End Sub
     Private Sub Get_jpg_size_sub_3()
         tmp = jpg_filename
-        ImgWidth = System.Drawing.Image.FromFile(tmp).Width
-        ImgHeight = System.Drawing.Image.FromFile(tmp).Height
+        ImgWidth = System.Drawing.Image.FromFile(tmp.Replace("\", "/")).Width
+        ImgHeight = System.Drawing.Image.FromFile(tmp.Replace("\", "/")).Height
     End Sub
     Private Sub ListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox1.SelectedIndexChanged
         '

@@ -257,7 +257,6 @@ Partial Public Class Form3
                                     jpg_fp = fp + 1
 
                                     need_got_jpg_rec = need_got_jpg_rec - 1
-                                    need_DL_jpg_rec = need_DL_jpg_rec - 1
 
                                 ElseIf buf11 = "" Then
                                     Thread.Sleep(1000)
@@ -303,9 +302,8 @@ Partial Public Class Form3
 
                                         jpg_url = gotjpg_url(2)
 
-                                        saveFileName1 = strPath_htm_jpg & login_ID_ & "\jpg\htm\" & gotjpg_url(1) & ".htm"
-                                        saveFileName1 = Replace(saveFileName1, "/", "_")
-                                        saveFileName1 = Replace(saveFileName1, "-", "_")
+                                        ' "/" and "-" become "_" in the file name only, not in the folder.
+                                        saveFileName1 = strPath_htm_jpg & login_ID_ & "\jpg\htm\" & Replace(Replace(gotjpg_url(1), "/", "_"), "-", "_") & ".htm"
 
                                         PrintLine(fileNo30, "       strTmp1(1)  : " & gg(1))
 
@@ -341,9 +339,8 @@ Partial Public Class Form3
                                         GeteQSL_cfm = GeteQSL_cfm & "QSOHour=" & QSOHour & "&QSOMinute=" & QSOMinute
                                         downLoadFile = downLoadFile & GeteQSL_cfm
 
-                                        saveFileName1 = Replace(saveFileName1, "/", "_")
-                                        saveFileName1 = Replace(saveFileName1, "-", "_")
-
+                                        ' No image is saved for this record until its image download succeeds.
+                                        Ret2 = -1
                                         Ret1 = URLDownloadToFile(0, downLoadFile, saveFileName1, 0, 0)
                                         Application.DoEvents()
 
@@ -363,9 +360,7 @@ Partial Public Class Form3
 
                                                         buf = Replace(buf, " ", "")
 
-                                                        saveFileName2 = strPath_htm_jpg & login_ID_ & "\jpg\" & gotjpg_url(1) & ".jpg"
-                                                        saveFileName2 = Replace(saveFileName2, "-", "_")
-                                                        saveFileName2 = Replace(saveFileName2, "/", "-")
+                                                        saveFileName2 = strPath_htm_jpg & login_ID_ & "\jpg\" & Replace(Replace(gotjpg_url(1), "-", "_"), "/", "-") & ".jpg"
                                                         downLoadFile = buf
 
                                                         Ret2 = URLDownloadToFile(0, downLoadFile, saveFileName2, 0, 0)

@@ -109,7 +109,7 @@ Public Class Form4
             .SizeMode = PictureBoxSizeMode.AutoSize
 
             ' FromFile keeps the image file open for as long as the bitmap is in use.
-            .Image = System.Drawing.Bitmap.FromFile(disp_jpg_name) 'ver 19N
+            .Image = System.Drawing.Bitmap.FromFile(disp_jpg_name.Replace("\", "/")) 'ver 19N
 
         End With
 

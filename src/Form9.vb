@@ -346,7 +346,7 @@ Public Class Form9
         If System.IO.File.Exists(disp_jpg_name_new) Then
             With PictureBox1
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = Image.FromFile(disp_jpg_name_new)
+                .Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
             End With
         End If
     End Sub
@@ -555,7 +555,7 @@ Public Class Form9
         If System.IO.File.Exists(disp_jpg_name_new) Then
             With PictureBox1
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = Image.FromFile(disp_jpg_name_new)
+                .Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
             End With
         End If
     End Sub

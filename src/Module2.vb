@@ -66,6 +66,8 @@ Module Module2
     End Sub
 
     ''' <summary>
+    ''' Each path is FolderName and the file name, as Windows' GetFiles gives it (Mono puts a "/"
+    ''' before the name).
     ''' Appends every .jpg in FolderName to FolderName_ary and got_jpg_name_ary. got_jpg_kazu counts
     ''' only this call's files, but fp is never reset here, so FolderName_ary keeps growing across
     ''' calls.
@@ -78,9 +80,9 @@ Module Module2
             ' A three-letter extension pattern also matches longer extensions that begin with jpg.
             For Each buf33 In Directory.GetFiles(FolderName, "*.jpg") 'D02-B
                 ReDim Preserve FolderName_ary(fp)
-                FolderName_ary(fp) = buf33
+                FolderName_ary(fp) = FolderName & Path.GetFileName(buf33)
                 fp += 1
-                got_jpg_name_ary.Add(buf33)
+                got_jpg_name_ary.Add(FolderName & Path.GetFileName(buf33))
                 got_jpg_kazu += 1
             Next buf33
         End If
@@ -94,7 +96,7 @@ Module Module2
         If FolderName.Length > 1 Then
             For Each buf33 In Directory.GetFiles(FolderName, "*.jpg") 'D02-B
                 ReDim Preserve FolderName_ary(fp)
-                FolderName_ary(fp) = buf33
+                FolderName_ary(fp) = FolderName & Path.GetFileName(buf33)
                 fp += 1
             Next buf33
         End If

@@ -1,0 +1,37 @@
+Public Class ImagesTest
+    Private Shared ReadOnly Qsos As String() = {"W1AW,20230806,0610,20M,FT8", "JA1ABC/1,20230807,1240,40M,FT8", "DL1ABC,20230901,0331,15M,FT8", "JA2XYZ,20230902,1115,40M,SSB", "VK2AAA,20231015,0945,20M,CW"}
+
+    Private Shared Function Jpgs(ByVal dir As String) As String()
+        Return Directory.GetFiles(Path.Combine(dir, "JA1TEST", "jpg"), "*.jpg").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray
+    End Function
+
+    ''' <summary>
+    ''' A first run, then 連続画像保存 ３ from record 1.
+    ''' </summary>
+    Private Shared Function Fetched(ByVal server As EqslServerHelper, ByVal texts As List(Of String)) As String
+        Dim dir As String = NewFolder()
+        Register(dir, "JA1TEST", Path.Combine(dir, "Hamlog.hdb"))
+        ArchiveTest.WithForm3(dir, texts, Sub(f3)
+                                              WaitFor(Function() texts.Count > 0 AndAlso f3.Enabled AndAlso f3.DataGridView2.Rows.Count > 1)
+                                              f3.DL3ToolStripMenuItem.PerformClick()
+                                          End Sub)
+        Return dir
+    End Function
+
+    <Fact>
+    Public Sub ContinuousSaveOfThreeSavesAndMarksThem()
+        Dim texts As New List(Of String)
+        Dim dir As String
+        Using server As New EqslServerHelper({"JA1TEST:secret"}, Qsos)
+            dir = Fetched(server, texts)
+        End Using
+        Assert.Equal({"DL1ABC_2023_09_01_0331_15M_FT8.jpg", "JA2XYZ_2023_09_02_1115_40M_SSB.jpg", "VK2AAA_2023_10_15_0945_20M_CW.jpg"}, Jpgs(dir))
+        Using img As Image = Image.FromFile(Path.Combine(dir, "JA1TEST", "jpg", "VK2AAA_2023_10_15_0945_20M_CW.jpg"))
+            Assert.Equal(480, img.Width)
+        End Using
+        Dim archive = ArchiveTest.ArchiveRows(dir)
+        Assert.Equal(3, archive.Count(Function(l) l.EndsWith(",*,")))
+        Assert.EndsWith(",*,", archive.Single(Function(l) l.Contains(",VK2AAA,")))
+        Assert.EndsWith(", ,", archive.Single(Function(l) l.Contains(",W1AW,")))
+    End Sub
+End Class
