@@ -537,9 +537,11 @@ Partial Public Class Form3
                 tmp5 = Archive_all_csv_ary(row, 5)
 
                 tmp1 = Replace(tmp1, "/", "-")
+                tmp2 = Replace(tmp2, "-", "_")
                 tmp3 = Replace(tmp3, ":", "")
-                ' The card file name is call_date_time_band_mode.jpg. "/" in the call becomes "-"
-                ' because Windows file names cannot contain "/", and ":" is removed from the time.
+                ' The card file name is call_date_time_band_mode.jpg, as the fetches save it. "/"
+                ' in the call becomes "-" because Windows file names cannot contain "/", the date
+                ' is YYYY_MM_DD and ":" is removed from the time.
                 tmp = tmp1 & "_" & tmp2 & "_" & tmp3 & "_" & tmp4 & "_" & tmp5 & ".jpg"
 
                 tmp0 = Trim(tmp0)
@@ -559,13 +561,13 @@ Partial Public Class Form3
 
                     If tmp = buf Then
                         ' This relies on the archive row with sequence n sitting at array row n -
-                        ' 1 and grid row n - 1. Sequences start at 1 and rise by one when
-                        ' make_all_Archive_csv_sub_2 writes the file.
+                        ' 1 and grid row n, below the header-text row 0. Sequences start at 1 and
+                        ' rise by one when make_all_Archive_csv_sub_2 writes the file.
                         Archive_all_csv_ary(fp1 - 1, 11) = "*"
 
                         ' The grid must already hold a row for every sequence. A missing row
                         ' throws and ends in the Catch.
-                        DataGridView2.Item(11, fp1 - 1).Value = "*"
+                        DataGridView2.Item(11, fp1).Value = "*"
                         Exit For
                     End If
                 Next jpg_no

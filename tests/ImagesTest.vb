@@ -8,30 +8,43 @@ Public Class ImagesTest
     ''' <summary>
     ''' A first run, then 連続画像保存 ３ from record 1.
     ''' </summary>
-    Private Shared Function Fetched(ByVal server As EqslServerHelper, ByVal texts As List(Of String)) As String
+    Private Shared Function Fetched(ByVal server As EqslServerHelper, ByVal texts As List(Of String), Optional ByVal after As Action(Of String, Form3) = Nothing) As String
         Dim dir As String = NewFolder()
         Register(dir, "JA1TEST", Path.Combine(dir, "Hamlog.hdb"))
         ArchiveTest.WithForm3(dir, texts, Sub(f3)
                                               WaitFor(Function() texts.Count > 0 AndAlso f3.Enabled AndAlso f3.DataGridView2.Rows.Count > 1)
                                               f3.DL3ToolStripMenuItem.PerformClick()
+                                              If after IsNot Nothing Then after(dir, f3)
                                           End Sub)
         Return dir
     End Function
 
     <Fact>
-    Public Sub ContinuousSaveOfThreeSavesAndMarksThem()
+    Public Sub ContinuousSaveOfThreeSavesAndMarksThemAndTheRedrawFollowsTheFiles()
         Dim texts As New List(Of String)
         Dim dir As String
+        Dim gridMarks As String() = Nothing
         Using server As New EqslServerHelper({"JA1TEST:secret"}, Qsos)
-            dir = Fetched(server, texts)
+            dir = Fetched(server, texts, Sub(d, f3)
+                                             File.Copy(Path.Combine(d, "JA1TEST", "jpg", "DL1ABC_2023_09_01_0331_15M_FT8.jpg"), Path.Combine(d, "DL1ABC.jpg"))
+                                             File.Copy(Path.Combine(d, "JA1TEST", "Archive", "JA1TEST_Archive.csv"), Path.Combine(d, "after_fetch.csv"))
+                                             File.Delete(Path.Combine(d, "JA1TEST", "jpg", "DL1ABC_2023_09_01_0331_15M_FT8.jpg"))
+                                             f3.GotJPGMarkToolStripMenuItem.PerformClick()
+                                             gridMarks = Enumerable.Range(1, 5).Select(Function(r) CStr(f3.DataGridView2.Item(11, r).Value).Trim).ToArray
+                                         End Sub)
         End Using
+        File.Move(Path.Combine(dir, "DL1ABC.jpg"), Path.Combine(dir, "JA1TEST", "jpg", "DL1ABC_2023_09_01_0331_15M_FT8.jpg"))
         Assert.Equal({"DL1ABC_2023_09_01_0331_15M_FT8.jpg", "JA2XYZ_2023_09_02_1115_40M_SSB.jpg", "VK2AAA_2023_10_15_0945_20M_CW.jpg"}, Jpgs(dir))
         Using img As Image = Image.FromFile(Path.Combine(dir, "JA1TEST", "jpg", "VK2AAA_2023_10_15_0945_20M_CW.jpg"))
             Assert.Equal(480, img.Width)
         End Using
-        Dim archive = ArchiveTest.ArchiveRows(dir)
+        Dim archive = File.ReadAllLines(Path.Combine(dir, "after_fetch.csv"))
         Assert.Equal(3, archive.Count(Function(l) l.EndsWith(",*,")))
         Assert.EndsWith(",*,", archive.Single(Function(l) l.Contains(",VK2AAA,")))
         Assert.EndsWith(", ,", archive.Single(Function(l) l.Contains(",W1AW,")))
+        ' After the redraw only the two cards still on disk are marked: VK2AAA (1) and JA2XYZ (3).
+        Dim redrawn = ArchiveTest.ArchiveRows(dir)
+        Assert.Equal({"     1", "     3"}, redrawn.Where(Function(l) l.EndsWith(",*,")).Select(Function(l) l.Split(","c)(0)))
+        Assert.Equal({"*", "*"}, {gridMarks(0), gridMarks(2)})
     End Sub
 End Class
