@@ -239,6 +239,7 @@ Public Class Form17
         ' same name.
         buf1 = Replace(buf1, "/", "-")
         buf1 = Replace(buf1, "%2F", "-")
+        buf2 = Replace(buf2, "-", "_")
         buf3 = Replace(buf3, "%3A", "")
         buf3 = Replace(buf3, ":", "")
 
@@ -549,7 +550,7 @@ Public Class Form17
         Me.Text = " " + login_ID + " " & ":  " & disp_jpg_name_new
 
         Label1.Text = buf1
-        If cnt = got_jpg_rec - 1 Then
+        If cnt = got_jpg_disp_rec - 1 Then
             Label2.Text = "番 号 ：　" & buf0 & "  最終"
         Else
             Label2.Text = "番 号 ：　" & buf0

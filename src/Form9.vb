@@ -298,6 +298,7 @@ Public Class Form9
 
         buf1 = Replace(buf1, "/", "-")
         buf1 = Replace(buf1, "%2F", "-")
+        buf2 = Replace(buf2, "-", "_")
         buf3 = Replace(buf3, "%3A", "")
         buf3 = Replace(buf3, ":", "")
 
@@ -543,9 +544,8 @@ Public Class Form9
         disp_jpg_name_new = strPath_htm_jpg & login_ID_ & "\jpg\" & buf1   'csvに記録された名称.jpg
         Text = " " & login_ID & " :  " & disp_jpg_name_new
         Label1.Text = buf1  'csvに記録された名称.jpg
-        ' The last entry is judged against the count of all marked rows, whatever category is
-        ' selected.
-        If cnt = got_jpg_rec - 1 Then
+        ' The last entry is judged against the count of the selected category's list.
+        If cnt = got_jpg_disp_rec - 1 Then
             Label2.Text = "番 号 ：　" & buf0 & "  最終"
         Else
             Label2.Text = "番 号 ：　" & buf0

@@ -85,6 +85,15 @@ Public Module Ui
     End Sub
 
     ''' <summary>
+    ''' Clicks the content of a grid cell, as the user does: the cell becomes current and
+    ''' CellContentClick is raised.
+    ''' </summary>
+    Public Sub ClickCell(ByVal grid As DataGridView, ByVal col As Integer, ByVal row As Integer)
+        grid.CurrentCell = grid.Item(col, row)
+        GetType(DataGridView).GetMethod("OnCellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New DataGridViewCellEventArgs(col, row)})
+    End Sub
+
+    ''' <summary>
     ''' Raises f's Activated as a window manager does when the form gets the focus (Xvfb has none).
     ''' </summary>
     Public Sub Activated(ByVal f As Form)

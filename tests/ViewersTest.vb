@@ -1,0 +1,58 @@
+Public Class ViewersTest
+    ''' <summary>
+    ''' An archive of four records, JA and DX in turn, each with its saved card.
+    ''' </summary>
+    Private Shared Function SavedCards() As String
+        Dim dir As String = NewFolder()
+        Register(dir, "JA1TEST", Path.Combine(dir, "Hamlog.hdb"))
+        Dim jpg As String = Path.Combine(dir, "JA1TEST", "jpg")
+        Directory.CreateDirectory(jpg)
+        Directory.CreateDirectory(Path.Combine(dir, "JA1TEST", "Archive"))
+        Dim rows = {"JA2XYZ,2023-09-02,11:15,40M,SSB", "W1AW,2023-08-06,06:10,20M,FT8", "JA1ABC/1,2023-08-07,12:40,40M,FT8", "DL1ABC,2023-09-01,03:31,15M,FT8"}
+        Dim lines As New List(Of String)
+        For n As Integer = 0 To rows.Length - 1
+            Dim f = rows(n).Split(","c)
+            lines.Add(Strings.Right("      " & (n + 1), 6) & "," & f(0) & "," & f(1) & "," & f(2) & "," & f(3) & "," & f(4) & ",Japan,-10,,Y,, ,")
+            Using bmp As New Bitmap(60, 40)
+                bmp.Save(Path.Combine(jpg, f(0).Replace("/", "-") & "_" & f(1).Replace("-", "_") & "_" & f(2).Replace(":", "") & "_" & f(3) & "_" & f(4) & ".jpg"), Imaging.ImageFormat.Jpeg)
+            End Using
+        Next
+        File.WriteAllLines(Path.Combine(dir, "JA1TEST", "Archive", "JA1TEST_Archive.csv"), lines)
+        Return dir
+    End Function
+
+    <Fact>
+    Public Sub ImageViewerSplitsTheSavedCardsIntoJaAndDxAndShowsThem()
+        Dim dir As String = SavedCards()
+        Dim counts As String() = Nothing
+        Dim clicked As String = Nothing
+        Dim shown As Boolean
+        Dim lastJa As String = Nothing
+        Ui.Run(dir, Sub()
+                        WhenShown(Of Form9)(Sub(f9)
+                                                counts = {f9.Label3.Text, f9.Label4.Text, f9.Label5.Text}
+                                                ' A click on the W1AW row shows its card.
+                                                Dim row As Integer = Enumerable.Range(0, f9.DataGridView2.Rows.Count).First(Function(r) CStr(f9.DataGridView2.Item(1, r).Value).Trim = "W1AW")
+                                                ClickCell(f9.DataGridView2, 1, row)
+                                                clicked = f9.Text
+                                                shown = f9.PictureBox1.Image IsNot Nothing
+                                                ' The JA のみ slideshow ends on the last JA card.
+                                                f9.RadioButton2.Checked = True
+                                                f9.NumericUpDown1.Value = 1
+                                                f9.Button1.PerformClick()
+                                                WaitFor(Function() f9.Label2.Text.Contains("最終"))
+                                                f9.Button2.PerformClick()
+                                                lastJa = f9.Label1.Text
+                                                f9.BackToolStripMenuItem.PerformClick()
+                                            End Sub)
+                        Dim f1 = Global.eQSL2Thw.My.MyProject.Forms.Form1
+                        f1.Show()
+                        f1.DispJPGMigiToolStripMenuItem.PerformClick()
+                        f1.ExitToolStripMenuItem.PerformClick()
+                    End Sub)
+        Assert.Equal({"4", "2", "2"}, counts)
+        Assert.EndsWith("W1AW_2023_08_06_0610_20M_FT8.jpg", clicked)
+        Assert.True(shown)
+        Assert.Equal("JA1ABC-1_2023_08_07_1240_40M_FT8.jpg", lastJa)
+    End Sub
+End Class
