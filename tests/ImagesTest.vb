@@ -47,4 +47,33 @@ Public Class ImagesTest
         Assert.Equal({"     1", "     3"}, redrawn.Where(Function(l) l.EndsWith(",*,")).Select(Function(l) l.Split(","c)(0)))
         Assert.Equal({"*", "*"}, {gridMarks(0), gridMarks(2)})
     End Sub
+    <Fact>
+    Public Sub AGridClickFetchesAMissingCardThenShowsIt()
+        Dim texts As New List(Of String)
+        Dim dir As String = NewFolder()
+        Register(dir, "JA1TEST", Path.Combine(dir, "Hamlog.hdb"))
+        Dim fetchedShown, savedShown As Boolean
+        Dim mark As String = Nothing
+        Using server As New EqslServerHelper({"JA1TEST:secret"}, Qsos)
+            ArchiveTest.WithForm3(dir, texts, Sub(f3)
+                                                  WaitFor(Function() texts.Count > 0 AndAlso f3.Enabled AndAlso f3.DataGridView2.Rows.Count > 1)
+                                                  WhenShown(Of Form4)(Sub(f4)
+                                                                          WaitFor(Function() f4.PictureBox1.Image IsNot Nothing)
+                                                                          fetchedShown = f4.PictureBox1.Image IsNot Nothing
+                                                                          f4.Close()
+                                                                      End Sub)
+                                                  ClickCell(f3.DataGridView2, 1, 2)
+                                                  mark = CStr(f3.DataGridView2.Item(11, 2).Value)
+                                                  WhenShown(Of Form8)(Sub(f8)
+                                                                          savedShown = f8.PictureBox1.Image IsNot Nothing
+                                                                          f8.Close()
+                                                                      End Sub)
+                                                  ClickCell(f3.DataGridView2, 1, 2)
+                                              End Sub)
+        End Using
+        Assert.True(fetchedShown)
+        Assert.Equal("*", mark)
+        Assert.Contains("DL1ABC_2023_09_01_0331_15M_FT8.jpg", Jpgs(dir))
+        Assert.True(savedShown)
+    End Sub
 End Class

@@ -127,9 +127,11 @@ Public Module Ui
     ''' Runs on the UI thread, also inside modal loops; a one-time entry is removed before it runs.
     ''' </summary>
     Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs)
-        ' Only the form on top (the last one shown) is answered, so a form whose Load is still
-        ' showing a message box is not taken yet.
-        Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+        ' Only the form on top (the last one shown) is answered, and only once its Load has ended
+        ' and Shown was raised (Mono's shown_raised), so a form whose Load is still running is not
+        ' taken yet.
+        Dim shownRaised = GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso CBool(shownRaised.GetValue(f)))
         If top Is Nothing Then Exit Sub
         For Each h In handlers.ToList
             If handlers.Contains(h) AndAlso h.Item1.Invoke(top) Then
