@@ -449,10 +449,9 @@ Partial Public Class Form2
                 FileClose(fileNo2)
                 ProgressBar1.Value = 1
                 buf1 = strPath_set & login_ID_ & "\Match_NG_Archive_csv2_Check_.txt"
-                ' The merged file replaces any earlier copy under this name, which has no dot
-                ' before txt. The temporary file is then deleted, and the unmerged check file
-                ' stays.
-                buf2 = strPath_set & login_ID_ & "\Match_NG_Archive_csv2_Check_txt"
+                ' The merged file replaces the check file, so Form13 shows the notes again. The
+                ' temporary file is then deleted.
+                buf2 = strPath_set & login_ID_ & "\Match_NG_Archive_csv2_Check.txt"
                 System.IO.File.Copy(buf1, buf2, True)
                 Dim FI As System.IO.FileInfo
                 FI = New System.IO.FileInfo(buf1)

@@ -25,6 +25,14 @@ Public Class Form2Test
                                                 f2.Button12.PerformClick()
                                                 f2.Button14.PerformClick()
                                                 f2.Button8.PerformClick()
+                                                ' Match NG check, a note on its K1ABC line in Form13, and the check again.
+                                                f2.Button1.PerformClick()
+                                                f2.EditToolStripMenuItem.PerformClick()
+                                                Dim f13 = Application.OpenForms.OfType(Of Form13).Single
+                                                f13.TextBox1.Text = String.Join(vbCrLf, f13.TextBox1.Lines.Select(Function(l) If(l.StartsWith("# K1ABC"), l & " QSL via bureau", l)))
+                                                f13.SaveToolStripMenuItem.PerformClick()
+                                                f13.Close()
+                                                f2.Button1.PerformClick()
                                                 f2.BackToolStripMenuItem.PerformClick()
                                             End Sub)
                         Dim f1 = Global.eQSL2Thw.My.MyProject.Forms.Form1
@@ -43,5 +51,7 @@ Public Class Form2Test
         Assert.Equal("J E", records(0).Split(ControlChars.Tab)(9))
         Assert.Equal("J -", records(1).Split(ControlChars.Tab)(9))
         Assert.Single(Directory.GetFiles(Path.Combine(id, "Backup")))
+        Dim check = File.ReadAllLines(Path.Combine(id, "Match_NG_Archive_csv2_Check.txt"))
+        Assert.Contains(check, Function(l) l.StartsWith("# K1ABC") AndAlso l.EndsWith("# QSL via bureau"))
     End Sub
 End Class
