@@ -727,13 +727,14 @@ Public Class Form15
                             index1 = mode_ary.IndexOf(buf)
                             QSO_Mode = index1.ToString
                             QSO_Mode_ = mode_ary(index1)
+                            sub_mode_str = buf
                             submode_flag = 1 'ON
                         End If
                         If InStr(tmp1, "<BAND:") > 0 Then
                             tmp2 = data114(j + 1)
-                            ' IndexOf is case-sensitive. This turns a band such as 20M into 20m
-                            ' before the lookup.
-                            tmp2 = Replace(tmp2, "M", "m")
+                            ' IndexOf is case-sensitive. This turns a band such as 20M or 70CM into
+                            ' 20m or 70cm, as the options read, before the lookup.
+                            tmp2 = LCase(tmp2)
                             Dim data15() As String
                             Dim data115() As String
                             data15 = New String() {"<"}
@@ -767,8 +768,9 @@ Public Class Form15
 
                     Next
 
+                    ' A SUBMODE is used in place of the MODE, whichever comes first in the record.
                     If submode_flag = 1 Then
-                        QSO_Mode = sub_mode_str
+                        QSO_Mode = mode_ary.IndexOf(sub_mode_str).ToString
                         QSO_Mode_ = sub_mode_str
 
                     End If

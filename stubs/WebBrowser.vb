@@ -261,20 +261,17 @@ Public Class HtmlElement
     End Function
 
     ''' <summary>
-    ''' IE's file-choosing window: a file-name box, Enter takes its text into the input.
+    ''' IE's file-choosing window: a file-name box; Enter (its 開く button) takes the name into the input.
     ''' </summary>
     Private Sub ChooseFile()
-        Using f As New Form With {.Text = "アップロードするファイルの選択", .Width = 520, .Height = 90, .KeyPreview = True}
+        Using f As New Form With {.Text = "アップロードするファイルの選択", .Width = 520, .Height = 90}
             Dim box As New TextBox With {.Dock = DockStyle.Top}
+            Dim ok As New Button With {.Text = "開く", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
             f.Controls.Add(box)
+            f.Controls.Add(ok)
+            f.AcceptButton = ok
             AddHandler f.Shown, Sub() box.Focus()
-            AddHandler f.KeyDown, Sub(s, e)
-                                      If e.KeyCode = Keys.Enter Then
-                                          SetAttribute("value", box.Text)
-                                          f.DialogResult = DialogResult.OK
-                                      End If
-                                  End Sub
-            f.ShowDialog()
+            If f.ShowDialog() = DialogResult.OK Then SetAttribute("value", box.Text)
         End Using
     End Sub
 

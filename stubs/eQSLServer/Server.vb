@@ -391,8 +391,11 @@ Public Class Server
                  "<INPUT TYPE=""submit"" NAME=""UploadButton"" VALUE=""Upload"">" & vbCrLf & "</FORM>")
             Exit Sub
         End If
+        ' The ADIF is the content of the part that carries a filename.
         Dim text As String = Encoding.UTF8.GetString(body)
-        Dim recs = Adif.Parse(text.Substring(Math.Max(text.IndexOf(vbCrLf & vbCrLf), 0)))
+        Dim part As Integer = text.IndexOf("filename=", StringComparison.OrdinalIgnoreCase)
+        Dim start As Integer = If(part < 0, -1, text.IndexOf(vbCrLf & vbCrLf, part))
+        Dim recs = If(start < 0, New List(Of Dictionary(Of String, String)), Adif.Parse(text.Substring(start + 4)))
         AddSent(account, recs)
         Html(ctx, "Upload ADIF - eQSL.cc", "<P>Result: " & recs.Count & " out of " & recs.Count & " records added</P>")
     End Sub
@@ -407,8 +410,8 @@ Public Class Server
     ''' </summary>
     Private Sub EnterLog(ByVal ctx As HttpListenerContext, ByVal account As String, ByVal form As Dictionary(Of String, String))
         Dim years = Enumerable.Range(1990, DateTime.Now.Year - 1989).Select(Function(y) y.ToString)
-        Dim months = Enumerable.Range(1, 12).Select(Function(m) m.ToString("00"))
-        Dim days = Enumerable.Range(1, 31).Select(Function(d) d.ToString("00"))
+        Dim months = Globalization.CultureInfo.InvariantCulture.DateTimeFormat.AbbreviatedMonthNames.Take(12)
+        Dim days = Enumerable.Range(1, 31).Select(Function(d) d.ToString)
         Dim bands = {"2190M", "630M", "160M", "80M", "60M", "40M", "30M", "20M", "17M", "15M", "12M", "10M", "6M", "4M", "2M", "1.25M", "70CM", "33CM", "23CM", "13CM"}
         Dim modes = {"AM", "CW", "FM", "FT4", "FT8", "JT65", "JT9", "MFSK", "PSK31", "RTTY", "SSB", "SSTV"}
         If form.Count = 0 Then
@@ -417,19 +420,19 @@ Public Class Server
                  "<FORM ACTION=""News.cfm"" METHOD=""GET""><INPUT TYPE=""hidden"" NAME=""n"" VALUE=""1""></FORM>" & vbCrLf &
                  "<FORM ACTION=""enterLog.cfm"" METHOD=""POST"">" & vbCrLf &
                  "<INPUT TYPE=""text"" ID=""VisitorCallsign"" NAME=""VisitorCallsign"" VALUE="""">" & vbCrLf &
-                 "<SELECT NAME=""QSOYear"">" & vbCrLf & Options(years) & "</SELECT>" & vbCrLf &
-                 "<SELECT NAME=""QSOMonth"">" & vbCrLf & Options(months) & "</SELECT>" & vbCrLf &
-                 "<SELECT NAME=""QSODay"">" & vbCrLf & Options(days) & "</SELECT>" & vbCrLf &
+                 "<select name=""QSOYear"" id=""QSOYear"">" & vbCrLf & String.Concat(years.Select(Function(y) "<OPTION >" & y & "</OPTION>" & vbCrLf)) & "</select>" & vbCrLf &
+                 "<select name=""QSOMonth"" id=""QSOMonth"">" & vbCrLf & String.Concat(months.Select(Function(m, i) "<OPTION VALUE=""" & (i + 1) & """>" & m & "</OPTION>" & vbCrLf)) & "</select>" & vbCrLf &
+                 "<select name=""QSODay"" id=""QSODay"">" & vbCrLf & String.Concat(days.Select(Function(d) "<OPTION VALUE=""" & d & """>" & d & "</OPTION>" & vbCrLf)) & "</select>" & vbCrLf &
                  "<INPUT TYPE=""text"" ID=""QSOTime"" NAME=""QSOTime"" VALUE="""">" & vbCrLf &
-                 "<SELECT NAME=""QSOBand"">" & vbCrLf & Options(bands) & "</SELECT>" & vbCrLf &
-                 "<SELECT NAME=""QSOMode"">" & vbCrLf & Options(modes) & "</SELECT>" & vbCrLf &
+                 "<select name=""Band"" id=""Band"">" & vbCrLf & String.Concat(bands.Select(Function(b) "<OPTION VALUE=""" & b & """>" & b.ToLowerInvariant & "</OPTION>" & vbCrLf)) & "</select>" & vbCrLf &
+                 "<select name=""Mode"" id=""Mode"">" & vbCrLf & String.Concat(modes.Select(Function(m) "<OPTION VALUE=""" & m & """>" & m & "</OPTION>" & vbCrLf)) & "</select>" & vbCrLf &
                  "<INPUT TYPE=""text"" ID=""RSTSent"" NAME=""RSTSent"" VALUE="""">" & vbCrLf &
                  "<INPUT TYPE=""text"" ID=""Comment"" NAME=""Comment"" VALUE="""">" & vbCrLf &
                  "<INPUT TYPE=""submit"" NAME=""Submit"" VALUE=""Enter"">" & vbCrLf & "</FORM>")
             Exit Sub
         End If
         Dim qso As New Dictionary(Of String, String)
-        For Each k In {"VisitorCallsign", "QSOYear", "QSOMonth", "QSODay", "QSOTime", "QSOBand", "QSOMode", "RSTSent", "Comment"}
+        For Each k In {"VisitorCallsign", "QSOYear", "QSOMonth", "QSODay", "QSOTime", "Band", "Mode", "RSTSent", "Comment"}
             qso(k) = If(form.ContainsKey(k), form(k), "")
         Next
         Dim fields As String = String.Concat(qso.Select(Function(kv) "<INPUT TYPE=""hidden"" NAME=""" & kv.Key & """ VALUE=""" & WebUtility.HtmlEncode(kv.Value) & """>" & vbCrLf))
@@ -441,8 +444,8 @@ Public Class Server
             Exit Sub
         End If
         AddSent(account, {New Dictionary(Of String, String) From {
-            {"CALL", qso("VisitorCallsign")}, {"QSO_DATE", qso("QSOYear") & qso("QSOMonth") & qso("QSODay")}, {"TIME_ON", qso("QSOTime")},
-            {"BAND", qso("QSOBand")}, {"MODE", qso("QSOMode")}, {"RST_SENT", qso("RSTSent")}, {"QSLMSG", qso("Comment")}}})
+            {"CALL", qso("VisitorCallsign")}, {"QSO_DATE", qso("QSOYear") & CInt(Val(qso("QSOMonth"))).ToString("00") & CInt(Val(qso("QSODay"))).ToString("00")}, {"TIME_ON", qso("QSOTime").Replace(":", "")},
+            {"BAND", qso("Band")}, {"MODE", qso("Mode")}, {"RST_SENT", qso("RSTSent")}, {"QSLMSG", qso("Comment")}}})
         Html(ctx, "Log Entry - eQSL.cc", "<P>QSO with " & qso("VisitorCallsign") & " entered.</P>")
     End Sub
 End Class
