@@ -240,11 +240,9 @@ Public Class Form1
                 If Trim(buf) = "" Then
                 Else
                     Dim sAry1() As String = New String() {":"}
-                    ' Each line needs at least five ":" pieces: ID, password, the third field,
-                    ' then the HamLog path. The drive colon splits the path in two, and it is
-                    ' joined again here. "ID:PW:X:C:\Hamlog\Hamlog.hdb" gives the path
-                    ' "C:\Hamlog\Hamlog.hdb". A sixth piece is dropped, and fewer than five
-                    ' throws.
+                    ' Each line holds ID, password, the third field, then the HamLog path: the
+                    ' rest of the line after the third ":", with or without a drive colon.
+                    ' "ID:PW:X:C:\Hamlog\Hamlog.hdb" gives the path "C:\Hamlog\Hamlog.hdb".
                     Dim sAry2() As String = buf.Split(sAry1, StringSplitOptions.None)    'buf を " : " で分割
                     tmp1 = Trim(sAry2(0))
                     tmp2 = Trim(sAry2(1))

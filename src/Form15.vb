@@ -93,9 +93,9 @@ Public Class Form15
                     tmp1 = Trim(ary(0))
                     tmp2 = Trim(ary(1))
                     tmp3 = Trim(ary(2))
-                    ' The last field is a path with a drive colon, so parts 3 and 4 are joined
-                    ' again. For example, "id:pw:x:C:\dir" gives "C" and "\dir", rejoined as
-                    ' "C:\dir". A line with fewer than five parts throws.
+                    ' The rest of the line after the third ":" is the path, with or without a
+                    ' drive colon. For example, "id:pw:x:C:\dir" gives "C:\dir" and
+                    ' "id:pw:x:/home/log.hdb" gives "/home/log.hdb".
                     tmp4 = String.Join(":", ary, 3, ary.Length - 3)
                     ComboBox1.Items.Add("  " & ary(0))
                     login_ID_kazu = login_ID_kazu + 1
