@@ -24,14 +24,22 @@ Public Class Form6Test
         Assert.True(File.Exists(Path.Combine(dir, "ini", "Form6_posi.ini")))
         Assert.Contains("ver=2.03", File.ReadAllText(Path.Combine(dir, "eQSL2Thw.ini")))
 
-        ' The next start reads the ini and lists the ID again, without Form6.
+        ' The next start reads the ini and lists the ID again, without Form6; 設定 reopens Form6
+        ' with the saved account.
+        Dim listed As String() = Nothing
         Ui.Run(dir, Sub()
                         Dim f1 = Global.eQSL2Thw.My.MyProject.Forms.Form1
                         f1.Show()
                         Assert.Equal("  JA1TEST", f1.ComboBox1.Items(0))
                         Assert.Equal(hdb, hamlogpath)
                         Assert.Equal("Rmks1", idou_saki)
+                        WhenShown(Of Form6)(Sub(f6)
+                                                listed = f6.ListBox1.Items.Cast(Of String).ToArray
+                                                f6.Button6.PerformClick()
+                                            End Sub)
+                        f1.ConfigToolStripMenuItem.PerformClick()
                         f1.ExitToolStripMenuItem.PerformClick()
                     End Sub)
+        Assert.Equal({"JA1TEST"}, listed)
     End Sub
 End Class
