@@ -8,7 +8,6 @@ Public Class Form24Test
             "     2,K1ABC,2023-02-30,12:00,20M,FT8,United States,-10,,Y,,,"})
         Dim shown As String = Nothing
         Ui.Run(dir, Sub()
-                        OpenLog()
                         strPath_set = strPath
                         login_ID_ = "JA1TEST"
                         WhenShown(Of Form25)(Sub(f25)

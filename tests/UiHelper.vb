@@ -11,6 +11,7 @@ Public Module Ui
     ''' </summary>
     Private ReadOnly handlers As New List(Of Tuple(Of Func(Of Form, Boolean), Action(Of Form), Boolean))
     Private ReadOnly tickers As New List(Of System.Windows.Forms.Timer)
+    Private ReadOnly shownRaised As Reflection.FieldInfo = GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
 
     ''' <summary>
     ''' A timer does not tick again while its own Tick runs, so each answer hands the watch on to a new one.
@@ -64,13 +65,6 @@ Public Module Ui
         File.WriteAllLines(Path.Combine(dir, "eQSL2Thw.ini"), {"[Config]", "ver=2.03", "LogIn_URL=https://www.eqsl.cc/qslcard/login.cfm", "Allowable_range_of_time_error=15"})
         File.WriteAllLines(Path.Combine(dir, "LogIn_ID_1.ini"), {id & ":secret:no_use:" & hdb})
         File.WriteAllLines(Path.Combine(dir, "LogIn_ID_2.ini"), {""})
-    End Sub
-
-    ''' <summary>
-    ''' Opens error_log.txt as Form1_Load does, for code run without Form1.
-    ''' </summary>
-    Public Sub OpenLog()
-        FileOpen(fileNo30, strPath & "error_log.txt", OpenMode.Output)
     End Sub
 
     ''' <summary>
@@ -130,7 +124,6 @@ Public Module Ui
         ' Only the form on top (the last one shown) is answered, and only once its Load has ended
         ' and Shown was raised (Mono's shown_raised), so a form whose Load is still running is not
         ' taken yet.
-        Dim shownRaised = GetType(Form).GetField("shown_raised", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso CBool(shownRaised.GetValue(f)))
         If top Is Nothing Then Exit Sub
         For Each h In handlers.ToList
