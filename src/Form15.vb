@@ -357,8 +357,7 @@ Public Class Form15
     Private Sub BackToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackToolStripMenuItem.Click
         save_posi_Form()
         myUrl = New System.Uri("https://www.eqsl.cc/qslcard/logout.cfm")
-        ' Flag 99 makes the logout page load do nothing. Hide keeps the form's state for the next
-        ' time it is shown.
+        ' Flag 99 makes the logout page load do nothing.
         WebBrowser1_DocumentCompleted_flag = 99
         WebBrowser1.Url = myUrl
         Me.Close()

@@ -201,8 +201,7 @@ Public Class Form27
     Private Sub BackToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackToolStripMenuItem.Click
         ' The position is saved here, when leaving through the Back menu.
         save_posi_Form()
-        ' Hiding keeps the instance alive, so Load does not run again on reshow but Activated
-        ' does.
+        ' Closing ends the dialog; Form1 opens a new Form27 each time.
         Me.Close()
     End Sub
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged

@@ -303,7 +303,10 @@ Partial Public Class Form3
                                         jpg_url = gotjpg_url(2)
 
                                         ' "/" and "-" become "_" in the file name only, not in the folder.
-                                        saveFileName1 = strPath_htm_jpg & login_ID_ & "\jpg\htm\" & Replace(Replace(gotjpg_url(1), "/", "_"), "-", "_") & ".htm"
+                                        saveFileName1 = gotjpg_url(1)
+                                        saveFileName1 = Replace(saveFileName1, "/", "_")
+                                        saveFileName1 = Replace(saveFileName1, "-", "_")
+                                        saveFileName1 = strPath_htm_jpg & login_ID_ & "\jpg\htm\" & saveFileName1 & ".htm"
 
                                         PrintLine(fileNo30, "       strTmp1(1)  : " & gg(1))
 
@@ -339,7 +342,7 @@ Partial Public Class Form3
                                         GeteQSL_cfm = GeteQSL_cfm & "QSOHour=" & QSOHour & "&QSOMinute=" & QSOMinute
                                         downLoadFile = downLoadFile & GeteQSL_cfm
 
-                                        ' No image is saved for this record until its image download succeeds.
+                                        ' Ret2 stays -1 unless this record's image download succeeds: no mark, no count.
                                         Ret2 = -1
                                         Ret1 = URLDownloadToFile(0, downLoadFile, saveFileName1, 0, 0)
                                         Application.DoEvents()
@@ -360,7 +363,10 @@ Partial Public Class Form3
 
                                                         buf = Replace(buf, " ", "")
 
-                                                        saveFileName2 = strPath_htm_jpg & login_ID_ & "\jpg\" & Replace(Replace(gotjpg_url(1), "-", "_"), "/", "-") & ".jpg"
+                                                        saveFileName2 = gotjpg_url(1)
+                                                        saveFileName2 = Replace(saveFileName2, "-", "_")
+                                                        saveFileName2 = Replace(saveFileName2, "/", "-")
+                                                        saveFileName2 = strPath_htm_jpg & login_ID_ & "\jpg\" & saveFileName2 & ".jpg"
                                                         downLoadFile = buf
 
                                                         Ret2 = URLDownloadToFile(0, downLoadFile, saveFileName2, 0, 0)

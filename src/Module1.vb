@@ -63,16 +63,10 @@ Module Module1
 
     'THW DLLとの通信
     Public readbuffer As StringBuilder = New StringBuilder(1000)
-    ''' <summary>
-    ''' Declare without Ansi or Unicode passes strings as ANSI, in the system code page.
-    ''' </summary>
     Public Rno As Integer  'record no buffer for THW_read
     Public success As Integer
     Public datastring As String
     Public index As Integer
-    ''' <summary>
-    ''' A Boolean return in Declare is marshaled as a 4-byte Win32 BOOL.
-    ''' </summary>
     Public THindx As TIDXh
     Public thlog As TThLog
     Declare Function THW_append Lib "THW2VBNET.dll" Alias "THW_append" (ByVal handle As Integer, ByVal n As Integer, ByRef i As Integer) As Integer
@@ -98,13 +92,6 @@ Module Module1
     Public DataTbl(17) As String
     Public u_DataTbl(17) As String
 
-    ''' <summary>
-    ''' The StringBuilder is marshaled with its capacity as the buffer size. buffersize must not
-    ''' exceed that capacity (readbuffer holds 1000).
-    ''' </summary>
-    ''' <summary>
-    ''' i is 16-bit on the native side.
-    ''' </summary>
     ''' <summary>
     ''' These numbers are fixed once, when the module is first used. The added offsets, not later
     ''' FreeFile calls, keep them distinct.

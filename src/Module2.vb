@@ -103,6 +103,31 @@ Module Module2
 
     End Sub
 
+    ''' <summary>
+    ''' Sets MyCheck_str to "ja" for the prefixes 7J–7N, 8J–8N or JA–JS followed by a digit, and to
+    ''' "dx" otherwise. For example, "JA1ABC" and "7K1XYZ" give ja, while "JT1ABC" gives dx.
+    ''' MyCheck_fp is never reset here, so callers must zero it first or an earlier match carries
+    ''' over.
+    ''' </summary>
+    Public Sub JA_or_DX_check_sub_()
+
+        MyCheck = calls_chk Like "7[J-N]#*" 'True False
+        If MyCheck = True Then MyCheck_fp += 1
+
+        MyCheck = calls_chk Like "8[J-N]#*" 'True False
+        If MyCheck = True Then MyCheck_fp += 1
+
+        MyCheck = calls_chk Like "J[A-S]#*" 'True False
+        If MyCheck = True Then MyCheck_fp += 1
+
+        If MyCheck_fp > 0 Then
+            MyCheck_str = "ja"
+        Else
+            MyCheck_str = "dx"
+        End If
+
+    End Sub
+
     Public Sub UTC_to_JST_sub() 'CONVERT UTC TO JST = +9 2019-11-7 ADIF
 
         ' ymd_c must hold "yyyy/mm/dd hh:mm". Fewer parts throw IndexOutOfRangeException.

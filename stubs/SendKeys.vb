@@ -30,8 +30,4 @@ Public Class SendKeys
             End If
         End While
     End Sub
-
-    Public Shared Sub SendWait(ByVal keys As String)
-        Send(keys)
-    End Sub
 End Class

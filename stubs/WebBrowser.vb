@@ -168,12 +168,6 @@ Public Class HtmlElementCollection
         End Get
     End Property
 
-    Public ReadOnly Property Count As Integer
-        Get
-            Return items.Count
-        End Get
-    End Property
-
     Public Function GetElementsByName(ByVal name As String) As HtmlElementCollection
         Return New HtmlElementCollection(items.Where(Function(e) String.Equals(e.GetAttribute("name"), name, StringComparison.OrdinalIgnoreCase)))
     End Function

@@ -12,7 +12,7 @@ Public Class EqslServerHelper
     ''' accounts: "CALL:password" lines; qsos: ADIF records for the first account's inbox, as
     ''' "CALL,yyyyMMdd,HHmm,BAND,MODE" lines.
     ''' </summary>
-    Public Sub New(ByVal accounts As String(), ByVal qsos As IEnumerable(Of String), Optional ByVal geteqslLimit As Integer = 0)
+    Public Sub New(ByVal accounts As String(), ByVal qsos As IEnumerable(Of String))
         File.WriteAllLines(Path.Combine(Data, "accounts.txt"), accounts)
         account = accounts(0).Split(":"c)(0)
         SetInbox(qsos)
@@ -20,7 +20,7 @@ Public Class EqslServerHelper
         l.Start()
         Dim port As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
         l.Stop()
-        server = New eQSLServer.Server(port, Data, geteqslLimit)
+        server = New eQSLServer.Server(port, Data)
         server.Start()
         Environment.SetEnvironmentVariable("EQSL_URL", "http://127.0.0.1:" & port)
     End Sub

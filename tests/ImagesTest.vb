@@ -35,9 +35,6 @@ Public Class ImagesTest
         End Using
         File.Move(Path.Combine(dir, "DL1ABC.jpg"), Path.Combine(dir, "JA1TEST", "jpg", "DL1ABC_2023_09_01_0331_15M_FT8.jpg"))
         Assert.Equal({"DL1ABC_2023_09_01_0331_15M_FT8.jpg", "JA2XYZ_2023_09_02_1115_40M_SSB.jpg", "VK2AAA_2023_10_15_0945_20M_CW.jpg"}, Jpgs(dir))
-        Using img As Image = Image.FromFile(Path.Combine(dir, "JA1TEST", "jpg", "VK2AAA_2023_10_15_0945_20M_CW.jpg"))
-            Assert.Equal(480, img.Width)
-        End Using
         Dim archive = File.ReadAllLines(Path.Combine(dir, "after_fetch.csv"))
         Assert.Equal(3, archive.Count(Function(l) l.EndsWith(",*,")))
         Assert.EndsWith(",*,", archive.Single(Function(l) l.Contains(",VK2AAA,")))

@@ -2,7 +2,7 @@
 ' server (HttpListener on 127.0.0.1) that generates, from its own data folder, the pages the
 ' program requests, in the layouts its parsers read: the login pages, the Archive selector and
 ' month / day pages, the card pages (DisplayeQSL.cfm, GeteQSL.cfm) with the card image drawn from
-' the QSO's fields, DownloadInBox.cfm, and the upload (enterADIF.cfm) and Log Entry
+' the QSO's fields, and the upload (enterADIF.cfm) and Log Entry
 ' (enterLog.cfm) pages. Data folder: accounts.txt (CALL:password lines); CALL\inbox.adi (the
 ' QSOs received by that account); CALL\sent.adi (the QSOs it uploaded or entered, written here).
 ' Usage: mono eQSLServer.exe PORT DATA_FOLDER [GETEQSL_LIMIT_PER_MINUTE]
@@ -92,10 +92,8 @@ Public Class Server
     Private ReadOnly geteqslTimes As New List(Of DateTime)
     Private ReadOnly sessions As New Dictionary(Of String, String)
     Private ReadOnly lock As New Object
-    Public ReadOnly Port As Integer
 
     Public Sub New(ByVal port As Integer, ByVal dataDir As String, Optional ByVal geteqslLimit As Integer = 0)
-        Me.Port = port
         Me.dataDir = dataDir
         Me.geteqslLimit = geteqslLimit
         listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
@@ -233,10 +231,6 @@ Public Class Server
                         Case "/qslcard/displayeqsl.cfm"
                             Dim found = Inbox(account).FirstOrDefault(Function(x) x.Callsign = query("Callsign").ToUpperInvariant AndAlso x.QsoDate.ToString("yyyy-MM-dd HH:mm:00.0") = query("QSODate") AndAlso x.Band = query("Band").ToUpperInvariant AndAlso x.Mode = query("Mode").ToUpperInvariant)
                             CardPage(ctx, account, found)
-                        Case "/qslcard/downloadinbox.cfm"
-                            Html(ctx, "Download Inbox - eQSL.cc", "<UL>" & vbCrLf & "<LI><A HREF=""downloadedfiles/" & account.Replace("/", "_") & "_inbox.adi"">.ADI file</A>" & vbCrLf & "</UL>")
-                        Case "/downloadedfiles/" & account.Replace("/", "_").ToLowerInvariant & "_inbox.adi"
-                            Reply(ctx, IO.File.ReadAllBytes(Path.Combine(AccountDir(account), "inbox.adi")), "application/octet-stream")
                         Case "/qslcard/enteradif.cfm"
                             EnterAdif(ctx, account, body)
                         Case "/qslcard/enterlog.cfm"
