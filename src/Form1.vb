@@ -982,7 +982,7 @@ Public Class Form1
         Me.Text = " eQSL2Thw.exe ver " _
                       + ver _
                       + "     " _
-                      + login_ID_ary(1) _
+                      + login_ID _
                       + "     Form1    ログイン・ＩＤを変更する時は一度終了させる事。" _
                       + Space(60) _
                       + "@EVVOTEC"
@@ -1071,11 +1071,11 @@ Public Class Form1
             tmp = readbuffer.ToString
             If InStr(tmp, vbCr) > 0 Then
                 rec_have_flag += 1
-                PrintLine(fileNo4, Strings.Right(" " + CStr(j), 2) + " 項目  : " + tmp)
+                PrintLine(fileNo4, Strings.Right(" " + CStr(16), 2) + " 項目  : " + tmp)
             End If
             If InStr(tmp, vbLf) > 0 Then
                 rec_have_flag += 1
-                PrintLine(fileNo4, Strings.Right(" " + CStr(j), 2) + " 項目  : " + tmp)
+                PrintLine(fileNo4, Strings.Right(" " + CStr(16), 2) + " 項目  : " + tmp)
             End If
             buf = buf + tmp + ", ,"
             If rec_have_flag > 0 Then

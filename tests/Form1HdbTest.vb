@@ -4,7 +4,7 @@ Public Class Form1HdbTest
         Dim dir As String = NewFolder()
         Dim hdb As String = Path.Combine(dir, "Hamlog.hdb")
         File.WriteAllLines(hdb, {"W1AW	23/08/06	15:10J	599	599	14.074	FT8	291	FN31	J -	Hiram	CT				K",
-                                 "DL1ABC	23/09/01	03:30U	599	599	21.074	FT8	230	JO62	J -	Hans	Berlin	via eQSL\nnew line			DL"})
+                                 "DL1ABC	23/09/01	03:30U	599	599	21.074	FT8	230	JO62	J -	Hans	Berlin	via eQSL\nnew line			DL\nx"})
         Register(dir, "JA1TEST", hdb)
         Dim texts As New List(Of String)
         Ui.Run(dir, Sub()
@@ -17,6 +17,7 @@ Public Class Form1HdbTest
         Assert.Contains("1 件", texts.Single)
         Dim report As String = File.ReadAllText(Path.Combine(dir, "Hamlog_check.csv"))
         Assert.Contains("13 項目  : via eQSL", report)
+        Assert.Contains("16 項目  : DL", report)
         Assert.Contains("2      ,DL1ABC", report)
         Assert.DoesNotContain("W1AW", report)
     End Sub
