@@ -288,14 +288,14 @@ Partial Public Class Form3
             fp = DataGridView1.Rows.Count - 1
             fp2 = 0
             fp3 = 0
-            For row2 As Integer = 1 To fp
+            For row2 As Integer = 0 To fp
                 buf1 = DataGridView1(1, row2).Value
                 buf2 = DataGridView1(2, row2).Value
                 ' A row is highlighted when the cards got differ from the count now listed, i.e.
                 ' the month has new cards to fetch.
                 If buf1 <> buf2 Then
                     If fp2 = 0 Then
-                        fp3 = i
+                        fp3 = row2
                         fp2 = 1
                     End If
                     DataGridView1(0, row2).Style.BackColor = Color.Yellow

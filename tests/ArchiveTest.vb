@@ -58,16 +58,20 @@ Public Class ArchiveTest
         Dim texts As New List(Of String)
         Dim added As String = Nothing
         Dim painted As Color() = Nothing
+        Dim newMonth As Color
         Using server As New EqslServerHelper({"JA1TEST:secret"}, FirstQsos)
             WithForm3(dir, texts, Sub(f3) WaitFor(Function() texts.Count > 0 AndAlso f3.Enabled AndAlso f3.DataGridView2.Rows.Count > 1))
             server.SetInbox(FirstQsos.Concat({"VK2AAA,20231015,0945,20M,CW"}))
             WithForm3(dir, texts, Sub(f3)
                                       added = f3.Label7.Text
+                                      newMonth = f3.DataGridView1.Item(0, 0).Style.BackColor
                                       f3.OnlyAddhtmGetToolStripMenuItem1.PerformClick()
                                       painted = {f3.DataGridView2.Item(1, 0).Style.BackColor, f3.DataGridView2.Item(1, 1).Style.BackColor}
                                   End Sub)
         End Using
         Assert.Equal("追 加 あ り", added)
+        ' The new month is the newest, row 0 of the month list.
+        Assert.Equal(Color.Yellow, newMonth)
         Assert.Contains(texts, Function(t) t.Contains("Archive Selector に追加があります"))
         Dim archive = ArchiveRows(dir)
         Assert.Equal(4, archive.Length)
