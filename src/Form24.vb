@@ -37,7 +37,12 @@ Public Class Form24
     '' ==== <id>_Archive.csv の日時チェック ====
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim errors As New List(Of String)
-        For Each line As String In File.ReadAllLines(strPath_set & login_ID_ & "\Archive\" & login_ID_ & "_Archive.csv", Encoding.Default)
+        Dim archive_csv As String = strPath_set & login_ID_ & "\Archive\" & login_ID_ & "_Archive.csv"
+        If Not File.Exists(archive_csv) Then
+            MessageBox.Show(archive_csv & "　がありません。")
+            Exit Sub
+        End If
+        For Each line As String In File.ReadAllLines(archive_csv, Encoding.Default)
             Dim spx() As String = line.Split(","c)
             If spx.Length < 4 Then Continue For
             Dim dt As DateTime

@@ -24,4 +24,19 @@ Public Class Form24Test
         Assert.Contains("K1ABC,2023-02-30", lines(0))
         Assert.Contains("K1ABC,2023-02-30", shown)
     End Sub
+
+    <Fact>
+    Public Sub ArchiveCheckBeforeAnyArchiveSaysItIsMissing()
+        Dim texts As New List(Of String)
+        Ui.Run(NewFolder(), Sub()
+                                strPath_set = strPath
+                                login_ID_ = "JA1TEST"
+                                AnswerMessageBoxes(DialogResult.OK, texts)
+                                Using f24 As New Form24
+                                    f24.Show()
+                                    f24.Button2.PerformClick()
+                                End Using
+                            End Sub)
+        Assert.Contains("JA1TEST_Archive.csv　がありません", texts.Single)
+    End Sub
 End Class
