@@ -94,7 +94,7 @@ Public Class Form28
 
     Private Sub Form28_Activated(sender As Object, e As EventArgs) Handles MyBase.Activated
 
-        ' Activated fires on every return to this form, including after the folder dialog and
+        ' Activated fires when the form is shown, and this runs again after the folder dialog and
         ' Form29 close. This rescan can therefore move files in jpg_old_path each time, not only
         ' at load.
         search_jpg_eQSL2thw()                                   '全ｊｐｇ捜し５,6 文字
@@ -262,9 +262,10 @@ Public Class Form28
             ' GetFiles throws if the folder does not exist. A three-letter extension pattern like
             ' "*.jpg" also matches longer extensions beginning with .jpg.
             For Each fileName As String In Directory.GetFiles(FolderName, "*.jpg")
-                FullName = fileName
+                FullName = FolderName & Path.GetFileName(fileName)
                 ' This strips the folder prefix so only the file name is listed; the prefix
-                ' matches because GetFiles builds each path from the same string.
+                ' matches because the path is built from the same string (Mono's GetFiles puts a
+                ' "/" before the name).
                 FullName = Replace(FullName, FolderName, "")
                 ListBox3.Items.Add(FullName)
                 ' new_name_jpg_ary keeps entries from earlier calls; only ListBox3 and the count
@@ -291,7 +292,7 @@ Public Class Form28
         If FolderName.Length > 1 Then
             For Each jpg_file As String In Directory.GetFiles(FolderName, "*.jpg")
                 ''対象ファイル名.....コールサイン_01Aug2023_0610_70CM_FT8.jpg 等
-                fileName = jpg_file
+                fileName = FolderName & Path.GetFileName(jpg_file)
                 fileName = Replace(fileName, FolderName, "")          'ダイレクトを取り除く
 
                 old_callsign = fileName
@@ -423,7 +424,7 @@ Public Class Form28
 
         If FolderName.Length > 1 Then
             For Each fileName As String In Directory.GetFiles(FolderName, "*.jpg")
-                FullName = fileName
+                FullName = FolderName & Path.GetFileName(fileName)
                 FullName = Replace(FullName, FolderName, "")
                 If InStr(FullName, "_") > 0 Then
 
@@ -528,7 +529,7 @@ Public Class Form28
 
         If FolderName.Length > 1 Then
             For Each fileName As String In Directory.GetFiles(FolderName, "*.jpg")
-                FullName = fileName
+                FullName = FolderName & Path.GetFileName(fileName)
                 FullName = Replace(FullName, FolderName, "")
 
                 ' A name containing both "-" and "_" is tested by both blocks, so it can be listed
@@ -604,7 +605,7 @@ Public Class Form28
         Get_jpg_size_sub_1()
 
         ''表示
-        Dim bmp As New Bitmap(jpg_filename)
+        Dim bmp As New Bitmap(jpg_filename.Replace("\", "/"))
         Dim scale As Single  '大きさ
         ' The scale makes the preview about 338 pixels wide whatever the image size. A 1056 by 700
         ' image gives scale 0.32 and a 338 by 224 box.
@@ -622,7 +623,7 @@ Public Class Form28
         Get_jpg_size_sub_3()
 
         ''表示
-        Dim bmp As New Bitmap(jpg_filename)
+        Dim bmp As New Bitmap(jpg_filename.Replace("\", "/"))
         Dim scale As Single  '大きさ
         scale = 528 / ImgWidth * 0.64
         With PictureBox3
@@ -663,7 +664,7 @@ Public Class Form28
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        ' Both lists are refilled by Form28_Activated once the form is active again.
+        ' Both lists are refilled through Form28_Activated once the dialog closes.
         ListBox1.Items.Clear()
         ListBox3.Items.Clear()
         Dim FBD As New FolderBrowserDialog()
@@ -688,6 +689,7 @@ Public Class Form28
             ini.ini_write2()
 
         End If
+        Form28_Activated(Me, EventArgs.Empty)
     End Sub
 
     Private Sub BackToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BackToolStripMenuItem.Click
@@ -744,6 +746,7 @@ Public Class Form28
         ' This is modal; on return Form28_Activated rescans both folders.
         F29.ShowDialog(Me)
         F29.Dispose()
+        Form28_Activated(Me, EventArgs.Empty)
     End Sub
 
 End Class

@@ -23,18 +23,28 @@ Public Class JpgToolsTest
         Dim old As String = Path.Combine(dir, "old")
         Directory.CreateDirectory(old)
         File.WriteAllText(Path.Combine(old, "W1AW_06Aug2023_0610_70CM_FT8.jpg"), "card1")
+        Using bmp As New Bitmap(40, 30)
+            bmp.Save(Path.Combine(old, "VK2AAA_15Oct2023_0945_20M_CW.jpg"), Imaging.ImageFormat.Jpeg)
+        End Using
         File.WriteAllLines(Path.Combine(dir, "eQSL2Thw_2.ini"), {"[Config2]", "jpg_old_path=" & old & "\"})
         File.WriteAllText(Path.Combine(jpg, "K1ABC_2023-08-07_1240_40M_FT8.jpg"), "card2")
         File.WriteAllText(Path.Combine(jpg, "JA2XYZ_20230902_1115_40M_SSB.jpg"), "card3")
+        Dim listed As String() = Nothing
+        Dim shown As Boolean() = Nothing
         WithForm1(dir, Sub(f1)
                            WhenShown(Of Form28)(Sub(f28)
                                                     Activated(f28)
+                                                    f28.ListBox1.SelectedItem = "VK2AAA_15Oct2023_0945_20M_CW.jpg"
                                                     f28.RenameJPGToolToolStripMenuItem.PerformClick()
                                                     WhenShown(Of Form29)(Sub(f29)
                                                                              f29.Button2.PerformClick()
                                                                              f29.Close()
                                                                          End Sub)
                                                     f28.JPGRENAMEToolStripMenuItem.PerformClick()
+                                                    ' The lists are refilled when Form29 closes.
+                                                    listed = f28.ListBox3.Items.Cast(Of String).ToArray
+                                                    f28.ListBox3.SelectedItem = "VK2AAA_2023_10_15_0945_20M_CW.jpg"
+                                                    shown = {f28.PictureBox1.Image IsNot Nothing, f28.PictureBox3.Image IsNot Nothing}
                                                     f28.Close()
                                                 End Sub)
                            f1.JPGREMAMEToolStripMenuItem.PerformClick()
@@ -45,6 +55,8 @@ Public Class JpgToolsTest
         Assert.False(File.Exists(Path.Combine(jpg, "K1ABC_2023-08-07_1240_40M_FT8.jpg")))
         ' A name that needs no fix is not lost.
         Assert.Equal("card3", File.ReadAllText(Path.Combine(jpg, "JA2XYZ_20230902_1115_40M_SSB.jpg")))
+        Assert.Contains("K1ABC_2023_08_07_1240_40M_FT8.jpg", listed)
+        Assert.Equal({True, True}, shown)
     End Sub
 
     <Fact>
