@@ -54,7 +54,6 @@ Public Class Form10
             ListView1.Items.Add(fileNames(i), i)
             '後始末
             img.Dispose()
-            thm.Dispose()
         Next
         Me.Enabled = True
     End Sub

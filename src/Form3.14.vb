@@ -553,6 +553,8 @@ Partial Public Class Form3
                     tmp4 = spl_buf(0)
                 End If
 
+                ' The grid row starts from the mark the file will hold: " " until its card is found.
+                DataGridView2.Item(11, CInt(Val(tmp0))).Value = Archive_all_csv_ary(row, 11)
                 For jpg_no = 0 To fp - 1
                     ' Val of column 0 after Trim, so " 42" gives 42. Text that does not parse
                     ' gives 0, and the index -1 then throws into the Catch below.

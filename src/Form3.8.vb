@@ -440,8 +440,8 @@ Button17_sub_3_1_go_next:
         Else
 
             startDt = DateTime.Now
-            ' Fetches through Form4 must be at least 7 seconds apart. endDt is set outside this
-            ' handler, and a click that comes sooner only shows the message.
+            ' Fetches through Form4 must be at least 7 seconds apart. Form4 sets endDt when its
+            ' fetch ends, and a click that comes sooner only shows the message.
             If (startDt - endDt).TotalSeconds < 7 Then
                 MessageBox.Show("取得間隔を７秒以上あける事！")
                 GoTo DataGridView2_CellContentClick_NG

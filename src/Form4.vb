@@ -27,6 +27,7 @@ Public Class Form4
         Me.Text = " ｊｐｇ　取得中．．．．"
 
         Call get_jpg_sub()
+        endDt = DateTime.Now
 
     End Sub
 

@@ -24,8 +24,17 @@ Public Class ImagesTest
         Dim texts As New List(Of String)
         Dim dir As String
         Dim gridMarks As String() = Nothing
+        Dim thumbnails As Integer
         Using server As New EqslServerHelper({"JA1TEST:secret"}, Qsos)
             dir = Fetched(server, texts, Sub(d, f3)
+                                             ' サムネイル表示 draws the three cards.
+                                             WhenShown(Of Form10)(Sub(f10)
+                                                                      f10.DispToolStripMenuItem.PerformClick()
+                                                                      f10.ListView1.Refresh()
+                                                                      thumbnails = f10.ListView1.Items.Count
+                                                                      f10.Close()
+                                                                  End Sub)
+                                             f3.ThumbnailToolStripMenuItem.PerformClick()
                                              File.Copy(Path.Combine(d, "JA1TEST", "jpg", "DL1ABC_2023_09_01_0331_15M_FT8.jpg"), Path.Combine(d, "DL1ABC.jpg"))
                                              File.Copy(Path.Combine(d, "JA1TEST", "Archive", "JA1TEST_Archive.csv"), Path.Combine(d, "after_fetch.csv"))
                                              File.Delete(Path.Combine(d, "JA1TEST", "jpg", "DL1ABC_2023_09_01_0331_15M_FT8.jpg"))
@@ -35,6 +44,7 @@ Public Class ImagesTest
         End Using
         File.Move(Path.Combine(dir, "DL1ABC.jpg"), Path.Combine(dir, "JA1TEST", "jpg", "DL1ABC_2023_09_01_0331_15M_FT8.jpg"))
         Assert.Equal({"DL1ABC_2023_09_01_0331_15M_FT8.jpg", "JA2XYZ_2023_09_02_1115_40M_SSB.jpg", "VK2AAA_2023_10_15_0945_20M_CW.jpg"}, Jpgs(dir))
+        Assert.Equal(3, thumbnails)
         Dim archive = File.ReadAllLines(Path.Combine(dir, "after_fetch.csv"))
         Assert.Equal(3, archive.Count(Function(l) l.EndsWith(",*,")))
         Assert.EndsWith(",*,", archive.Single(Function(l) l.Contains(",VK2AAA,")))
@@ -42,7 +52,7 @@ Public Class ImagesTest
         ' After the redraw only the two cards still on disk are marked: VK2AAA (1) and JA2XYZ (3).
         Dim redrawn = ArchiveTest.ArchiveRows(dir)
         Assert.Equal({"     1", "     3"}, redrawn.Where(Function(l) l.EndsWith(",*,")).Select(Function(l) l.Split(","c)(0)))
-        Assert.Equal({"*", "*"}, {gridMarks(0), gridMarks(2)})
+        Assert.Equal({"*", "", "*"}, gridMarks.Take(3))
     End Sub
     <Fact>
     Public Sub AGridClickFetchesAMissingCardThenShowsIt()
@@ -66,11 +76,15 @@ Public Class ImagesTest
                                                                           f8.Close()
                                                                       End Sub)
                                                   ClickCell(f3.DataGridView2, 1, 2)
+                                                  ' Another missing card within 7 seconds of the fetch is not fetched.
+                                                  WhenShown(Of Form4)(Sub(f4) f4.Close())
+                                                  ClickCell(f3.DataGridView2, 1, 1)
                                               End Sub)
         End Using
         Assert.True(fetchedShown)
         Assert.Equal("*", mark)
         Assert.Contains("DL1ABC_2023_09_01_0331_15M_FT8.jpg", Jpgs(dir))
         Assert.True(savedShown)
+        Assert.Contains("取得間隔を７秒以上あける事！", texts)
     End Sub
 End Class
