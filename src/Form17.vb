@@ -290,8 +290,10 @@ Public Class Form17
         If File.Exists(disp_jpg_name_new) Then
 
             With PictureBox1
+                ' A copy of the loaded jpg: Mono does not draw the jpg's own 24-bit image in an AutoSize
+                ' box once the form is shown.
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
+                .Image = New Bitmap(Image.FromFile(disp_jpg_name_new.Replace("\", "/")))
             End With
         End If
 
@@ -560,7 +562,7 @@ Public Class Form17
 
             With PictureBox1
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
+                .Image = New Bitmap(Image.FromFile(disp_jpg_name_new.Replace("\", "/")))
             End With
 
 

@@ -346,8 +346,10 @@ Public Class Form9
         '.jpgが有るかを調べ、
         If System.IO.File.Exists(disp_jpg_name_new) Then
             With PictureBox1
+                ' A copy of the loaded jpg: Mono does not draw the jpg's own 24-bit image in an AutoSize
+                ' box once the form is shown.
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
+                .Image = New Bitmap(Image.FromFile(disp_jpg_name_new.Replace("\", "/")))
             End With
         End If
     End Sub
@@ -555,7 +557,7 @@ Public Class Form9
         If System.IO.File.Exists(disp_jpg_name_new) Then
             With PictureBox1
                 .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
+                .Image = New Bitmap(Image.FromFile(disp_jpg_name_new.Replace("\", "/")))
             End With
         End If
     End Sub

@@ -13,7 +13,8 @@ Public Class ViewersTest
         For n As Integer = 0 To rows.Length - 1
             Dim f = rows(n).Split(","c)
             lines.Add(Strings.Right("      " & (n + 1), 6) & "," & f(0) & "," & f(1) & "," & f(2) & "," & f(3) & "," & f(4) & ",Japan,-10,,Y,, ,")
-            Using bmp As New Bitmap(60, 40)
+            Using bmp As New Bitmap(60, 40), g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.Red)
                 bmp.Save(Path.Combine(jpg, f(0).Replace("/", "-") & "_" & f(1).Replace("-", "_") & "_" & f(2).Replace(":", "") & "_" & f(3) & "_" & f(4) & ".jpg"), Imaging.ImageFormat.Jpeg)
             End Using
         Next
@@ -21,12 +22,27 @@ Public Class ViewersTest
         Return dir
     End Function
 
+    ''' <summary>
+    ''' Whether the screen shows the red card in the middle of the picture box (waits for the paint).
+    ''' </summary>
+    Private Shared Function CardShown(ByVal pb As PictureBox) As Boolean
+        Dim shown As Boolean
+        WaitFor(Function()
+                    Using b As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(b)
+                        g.CopyFromScreen(pb.PointToScreen(New Point(pb.Width \ 2, pb.Height \ 2)), Point.Empty, New Size(1, 1))
+                        shown = b.GetPixel(0, 0).R > 200 AndAlso b.GetPixel(0, 0).G < 60
+                    End Using
+                    Return shown
+                End Function)
+        Return shown
+    End Function
+
     <Fact>
     Public Sub ImageViewerSplitsTheSavedCardsIntoJaAndDxAndShowsThem()
         Dim dir As String = SavedCards()
         Dim counts As String() = Nothing
         Dim clicked As String = Nothing
-        Dim shown As Boolean
+        Dim shown, shownBelow As Boolean
         Dim lastJa As String = Nothing
         Ui.Run(dir, Sub()
                         WhenShown(Of Form9)(Sub(f9)
@@ -35,7 +51,7 @@ Public Class ViewersTest
                                                 Dim row As Integer = Enumerable.Range(0, f9.DataGridView2.Rows.Count).First(Function(r) CStr(f9.DataGridView2.Item(1, r).Value).Trim = "W1AW")
                                                 ClickCell(f9.DataGridView2, 1, row)
                                                 clicked = f9.Text
-                                                shown = f9.PictureBox1.Image IsNot Nothing
+                                                shown = CardShown(f9.PictureBox1)
                                                 ' The JA のみ slideshow ends on the last JA card.
                                                 f9.RadioButton2.Checked = True
                                                 f9.NumericUpDown1.Value = 1
@@ -48,11 +64,18 @@ Public Class ViewersTest
                         Dim f1 = Global.eQSL2Thw.My.MyProject.Forms.Form1
                         f1.Show()
                         f1.DispJPGMigiToolStripMenuItem.PerformClick()
+                        WhenShown(Of Form17)(Sub(f17)
+                                                 ClickCell(f17.DataGridView2, 1, 0)
+                                                 shownBelow = CardShown(f17.PictureBox1)
+                                                 f17.Close()
+                                             End Sub)
+                        f1.DispJPGShitaToolStripMenuItem.PerformClick()
                         f1.ExitToolStripMenuItem.PerformClick()
                     End Sub)
         Assert.Equal({"4", "2", "2"}, counts)
         Assert.EndsWith("W1AW_2023_08_06_0610_20M_FT8.jpg", clicked)
         Assert.True(shown)
+        Assert.True(shownBelow)
         Assert.Equal("JA1ABC-1_2023_08_07_1240_40M_FT8.jpg", lastJa)
     End Sub
 End Class
