@@ -61,7 +61,7 @@ Public Class Form14
         Dim fileName As String
         fileName = fileName1
 
-        If True Then
+        If System.IO.File.Exists(fileName) Then
             dt = ds.Tables.Add()
 
             'カラムの設定

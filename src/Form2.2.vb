@@ -93,12 +93,15 @@ Partial Public Class Form2
 
 				If Trim(hamlogpath) = "" Then
 					MessageBox.Show("Hamlog.hdb のフルパスをメニューの [ 環境設定 ] にて設定して下さい。")
-					' Application.Exit does not leave this method, so the steps below still run.
+					' Application.Exit alone does not leave this method, and under Mono it leaves the
+					' process running with no window; End ends the program here.
 					Application.Exit()
+					End
 				End If
 				If System.IO.File.Exists(hamlogpath) = False Then
 					MessageBox.Show(hamlogpath & "　がありません")
 					Application.Exit()
+					End
 				End If
 
 
@@ -144,9 +147,10 @@ Partial Public Class Form2
 			fileName1 = strPath_set + login_ID_ & "\" & "Archive\new_add_Archive.csv"
 
 			'----------------------
+			new_add_Archive_csv_rec = 0
+			new_add_Archive_csv2_rec = 0
 			If System.IO.File.Exists(fileName1) Then
-				' Both counts take the record total. If the file is absent, both keep the value
-				' they held before.
+				' Both counts take the record total. If the file is absent, both stay 0.
 				PrintLine(fileNo30, fileName1 & "  があります。")
 				count_file_rec_filename = fileName1
 				count_file_rec_sub()

@@ -130,30 +130,30 @@ Partial Public Class Form2
 
     Private Sub MatchOKhdbcsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchOKhdbcsvToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub MatchOKhdbcsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchOKhdbcsvToolStripMenuItem.Click")
-        ' call_form_flag is set before the modeless form opens. Each click opens a new instance.
+        ' call_form_flag is set before the form opens. Each click opens a new instance.
         call_form_flag = 2
         Dim Namechangeform As New Form11
-        Namechangeform.Show()
+        Namechangeform.ShowDialog(Me)
     End Sub
 
     Private Sub MatchNGArchivecsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchNGArchivecsvToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub MatchNGArchivecsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchNGArchivecsvToolStripMenuItem.Click")
         call_form_flag = 2
         Dim Namechangeform As New Form12
-        Namechangeform.Show()
+        Namechangeform.ShowDialog(Me)
     End Sub
 
     Private Sub NeedupdatehdbcsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NeedupdatehdbcsvToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub NeedupdatehdbcsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NeedupdatehdbcsvToolStripMenuItem.Click")
         call_form_flag = 2
         Dim Namechangeform As New Form14
-        Namechangeform.Show()
+        Namechangeform.ShowDialog(Me)
     End Sub
 
     Private Sub MatchresultToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchresultToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub MatchresultToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NeedupdatehdbcsvToolStripMenuItem.Click")
         Dim Namechangeform As New Form20
-        Namechangeform.Show()
+        Namechangeform.ShowDialog(Me)
     End Sub
 
     Private Sub CheckBox2_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox2.CheckedChanged
@@ -175,7 +175,7 @@ Partial Public Class Form2
         PrintLine(fileNo30, "    Private Sub EditToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles EditToolStripMenuItem.Click")
         call_form_flag = 2
         Dim Namechangeform As New Form13
-        Namechangeform.Show()
+        Namechangeform.ShowDialog(Me)
     End Sub
 
     Private Sub load_posi_Form()
