@@ -451,6 +451,7 @@ Partial Public Class Form2
         For fpft As Integer = fp1 To fp2 - 1
             If DataGridView1.Item(16, fpft).Style.BackColor = Color.Yellow And fpft > 2 Then
                 DataGridView1.FirstDisplayedScrollingRowIndex = fpft - 2
+                DataGridView1.CurrentCell = DataGridView1.Item(16, fpft)
                 fp1 = fpft + 1
                 find_flag = 1
                 Exit For
@@ -474,6 +475,7 @@ Partial Public Class Form2
         For fpft As Integer = fp1 To fp2 - 1
             If DataGridView1.Item(16, fpft).Style.BackColor = Color.Yellow And fpft > 2 Then
                 DataGridView1.FirstDisplayedScrollingRowIndex = fpft - 2
+                DataGridView1.CurrentCell = DataGridView1.Item(16, fpft)
                 fp1 = fpft + 1
                 find_flag = 1
                 Exit For
