@@ -513,8 +513,9 @@ Public Class Form15
                                     ' after those 8 characters, the fp2 length digits and ">",
                                     ' which gives fp1 + 9 + fp2. For example, "<QSLMSG:12>" found
                                     ' at 40 puts the value at 51, and fp3 = 12 is the declared
-                                    ' length.
-                                    tmp8 = MidB(tmp, fp1 + 9 + fp2, fp3)
+                                    ' length. The position counts characters and the length Shift_JIS
+                                    ' bytes, so MidB cuts from the rest of the record.
+                                    tmp8 = MidB(Mid(tmp, fp1 + 9 + fp2), 1, fp3)
 
                                     ' Removes every occurrence of the extracted message text from
                                     ' the record, then the tag itself, so the record can go to the

@@ -44,7 +44,7 @@ Public Class UploadTest
         Dim sent As String = Nothing
         Dim dir As String = WithForm15(Header &
             "<CALL:4>W1AW <QSO_DATE:8>20230806 <TIME_ON:4>0610 <BAND:3>20M <MODE:3>FT8 <RST_SENT:3>-10 <EOR>" & vbCrLf &
-            "<CALL:6>DL1ABC <QSO_DATE:8>20230901 <TIME_ON:4>0331 <BAND:3>15M <MODE:3>FT8 <RST_SENT:3>-05 <QSLMSG:10>ありがとう <EOR>" & vbCrLf &
+            "<CALL:6>DL1ABC <QSO_DATE:8>20230901 <TIME_ON:4>0331 <BAND:3>15M <MODE:3>FT8 <RST_SENT:3>-05 <NAME:4>太郎 <QSLMSG:10>ありがとう <EOR>" & vbCrLf &
             "<CALL:6>JA2XYZ <QSO_DATE:8>20230902 <TIME_ON:4>1115 <BAND:3>40M <MODE:3>SSB <RST_SENT:2>59 <QSLMSG:10>ありがとう <EOR>" & vbCrLf,
             Sub(f15)
                 f15.Button3.PerformClick()
@@ -53,10 +53,10 @@ Public Class UploadTest
                 WaitFor(Function() f15.WebBrowser1.DocumentText.Contains("Result"))
             End Sub, sent)
         ' ADIF lengths count Shift_JIS bytes, as HAMLOG writes them. The DX record with Japanese goes to
-        ' the upload without its QSLMSG; the JA one to Log Entry.
+        ' the upload without its QSLMSG, also with Japanese before it; the JA one to Log Entry.
         Dim nashi As String = File.ReadAllText(Path.Combine(dir, "JA1TEST", "nashi", "mylog_nashi.adi"))
         Assert.Contains("<CALL:4>W1AW", nashi)
-        Assert.Contains("<CALL:6>DL1ABC <QSO_DATE:8>20230901 <TIME_ON:4>0331 <BAND:3>15M <MODE:3>FT8 <RST_SENT:3>-05 ", nashi)
+        Assert.Contains("<CALL:6>DL1ABC <QSO_DATE:8>20230901 <TIME_ON:4>0331 <BAND:3>15M <MODE:3>FT8 <RST_SENT:3>-05 <NAME:4>太郎 ", nashi)
         Assert.DoesNotContain("QSLMSG", nashi)
         Assert.DoesNotContain("ありがとう", nashi)
         Assert.DoesNotContain("JA2XYZ", nashi)
