@@ -8,7 +8,7 @@ Public Class Form10
         Dim newImage As New Bitmap(w, h)
         Dim og As Graphics = Graphics.FromImage(newImage)
         '背景を白で塗りつぶす
-        og.FillRectangle(New SolidBrush(Color.White), 0, 0, w, h)
+        og.FillRectangle(Brushes.White, 0, 0, w, h)
         '元画像を縮小して描画する
         Dim ratioW As Double = CDbl(w) / image.Width
         Dim ratioH As Double = CDbl(h) / image.Height
@@ -30,6 +30,7 @@ Public Class Form10
         ' DoEvents lets the disabled state paint before the loop blocks.
         Me.Enabled = False
         Application.DoEvents()
+        Try
         '
         Me.Text = " " & login_ID & " :   サムネイル画像表示"
 
@@ -44,6 +45,8 @@ Public Class Form10
         ' Thumbnails are made at exactly the ImageList size, so the list does not stretch them.
         ImageList1.ImageSize = New Size(imgWidth, imgHeight)
         ListView1.LargeImageList = ImageList1
+        ListView1.Items.Clear()
+        ImageList1.Images.Clear()
         For i As Integer = 0 To fileNames.Length - 1
             '縮小画像を作成する
             Dim img As Image = Image.FromFile(fileNames(i).Replace("\", "/"))
@@ -55,7 +58,9 @@ Public Class Form10
             '後始末
             img.Dispose()
         Next
+        Finally
         Me.Enabled = True
+        End Try
     End Sub
 
     Private Sub BackToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackToolStripMenuItem.Click

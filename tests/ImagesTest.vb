@@ -27,8 +27,9 @@ Public Class ImagesTest
         Dim thumbnails As Integer
         Using server As New EqslServerHelper({"JA1TEST:secret"}, Qsos)
             dir = Fetched(server, texts, Sub(d, f3)
-                                             ' サムネイル表示 draws the three cards.
+                                             ' サムネイル表示 draws the three cards, once however often 表示 is clicked.
                                              WhenShown(Of Form10)(Sub(f10)
+                                                                      f10.DispToolStripMenuItem.PerformClick()
                                                                       f10.DispToolStripMenuItem.PerformClick()
                                                                       f10.ListView1.Refresh()
                                                                       thumbnails = f10.ListView1.Items.Count
