@@ -65,6 +65,7 @@ Public Class Form11
         Dim i As Integer
         Dim linedata() As String
         Dim MemberCount As Integer
+        If System.IO.File.Exists(tsmf8_csvPath) Then
         Using streamReader As StreamReader = New StreamReader(tsmf8_csvPath, System.Text.Encoding.GetEncoding("SHIFT_JIS"))
             While streamReader.Peek() <> -1
                 i = i + 1
@@ -86,6 +87,7 @@ Public Class Form11
                 End If
             End While
         End Using
+        End If
 
         Me.DataGridView1.DataSource = dataTable
 
