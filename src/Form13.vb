@@ -157,6 +157,7 @@ Public Class Form13
         FileOpen(fileNo2, fileName2, OpenMode.Output)
         fp = 0
         Using fs As New StreamReader(fileName1, System.Text.Encoding.Default)
+          Try
 
             ' The first line is skipped and is never copied to the memo.
             ttmp = fs.ReadLine()
@@ -167,7 +168,7 @@ Public Class Form13
                 If InStr(ttmp, "#") > 0 Then
                     Dim delimStr As String() = {"#"}
                     Dim array As String() = ttmp.Split(delimStr, StringSplitOptions.None)
-                    ttmp12 = array(3)
+                    ttmp12 = If(array.Length > 3, array(3), "")
                     If Trim(ttmp12) <> "" Then
                         PrintLine(fileNo2, ttmp)
                         fp = fp + 1
@@ -175,7 +176,9 @@ Public Class Form13
                 End If
             Loop
             fs.Close()
+          Finally
             FileClose(fileNo2)
+          End Try
 
             ' When no line qualifies, the memo file is deleted rather than left empty.
             If fp = 0 Then
