@@ -217,19 +217,23 @@ Public Class Form19
 
         'add 2014/09/22 EVVOTEC
         imageDir = strPath_set & login_ID_ & "\jpg"
-        jpgFiles = Directory.GetFiles(imageDir, "*.jpg")
+        If Directory.Exists(imageDir) Then
+            jpgFiles = Directory.GetFiles(imageDir, "*.jpg")
+        Else
+            jpgFiles = New String() {}
+        End If
         'muki 0
-        tmp = jpgFiles(0)
+        If jpgFiles.Length > 0 Then tmp = jpgFiles(0)
         fp = jpgFiles.Length
 
-        ' Combo pages are counted in blocks of 300, whatever disp_kazu is. With 650 files, shou =
-        ' 2 and amari = 50, giving pages 1 to 3. With 600 files, pages 1 to 3 are still listed.
-        shou = fp \ 300
-        amari = fp Mod 300
+        ' Combo pages are counted in blocks of 100, matching disp_kazu. With 650 files, shou =
+        ' 6 and amari = 50, giving pages 1 to 7. With 600 files, pages 1 to 6 are listed.
+        shou = fp \ 100
+        amari = fp Mod 100
 
         ComboBox1.Text = 1
 
-        For i As Integer = 1 To shou + 1
+        For i As Integer = 1 To shou + If(amari > 0, 1, 0)
 
             ComboBox1.Items.Add(i)
 
@@ -301,7 +305,7 @@ Public Class Form19
 
                 ImageList1.Images.Add(thumbImage)
 
-                ListView1.Items.Add(Imaging.ImageFormat.Jpeg.ToString(), index)
+                ListView1.Items.Add(filename, ImageList1.Images.Count - 1)
 
 finish:
                 img.Dispose()
@@ -324,7 +328,7 @@ finish:
         Dim g As Graphics = Graphics.FromImage(thumbnail)
 
         '背景を白で塗りつぶす
-        g.FillRectangle(New SolidBrush(Color.White), 0, 0, w, h)
+        g.FillRectangle(Brushes.White, 0, 0, w, h)
         '縮小画像を描画する
         Dim wRatio As Double = w / image.Width
         Dim hRatio As Double = h / image.Height
@@ -362,11 +366,13 @@ finish:
 
         disp_kazu = 100
 
-        ' Pages are counted from 1 and each page spans disp_kazu - 1 positions. With disp_page = 2
-        ' and disp_kazu = 100, fp1 = 99 and fp2 = 198; page 1 covers 0 to 99. Val at ComboBox1
+        ' Pages are counted from 1 and each page spans disp_kazu positions. With disp_page = 2
+        ' and disp_kazu = 100, fp1 = 100 and fp2 = 199; page 1 covers 0 to 99. Val at ComboBox1
         ' gives 0 for non-numeric text.
-        fp1 = (disp_page - 1) * (disp_kazu - 1)
-        fp2 = ((disp_page - 1) * (disp_kazu - 1)) + (disp_kazu - 1)
+        If disp_page < 1 Then disp_page = 1
+        fp1 = (disp_page - 1) * disp_kazu
+        fp2 = ((disp_page - 1) * disp_kazu) + (disp_kazu - 1)
+        If fp2 > jpgFiles.Length - 1 Then fp2 = jpgFiles.Length - 1
 
         shou = 1
 
@@ -374,7 +380,7 @@ finish:
 
         disp_Continent = "EU"
 
-        For z As Integer = 0 To shou
+        For z As Integer = 0 To shou - 1
 
             Label1.Text = (z + 1).ToString
             Label1.Refresh()
@@ -385,15 +391,9 @@ finish:
                 ' per j, even if the list holds it twice.
                 For k As Integer = 0 To jpg_eu_rec - 1
 
-                    Dim comma(0) As String
-                    comma(0) = "\"
-
-                    Dim buf As String() = jpgFiles(j).Split(comma, StringSplitOptions.None)
-
-                    ' Index 4 of the backslash split must be the file name, so this match depends
-                    ' on how deep imageDir sits. For example, "C:\a\b\jpg\X.jpg" splits into "C:",
-                    ' "a", "b", "jpg", "X.jpg".
-                    If EU_jpg_list_ary(k) = buf(4) Then
+                    ' Only the file name part of the path is compared, so this match does not
+                    ' depend on how deep imageDir sits.
+                    If EU_jpg_list_ary(k) = IO.Path.GetFileName(jpgFiles(j)) Then
 
                         '2014/09/22 add
                         'サムネイルのサイズを設定する
@@ -402,7 +402,7 @@ finish:
 
                         '一覧に表示する
                         ImageList1.Images.Add(thumbnail)
-                        ListView1.Items.Add(jpgFiles(j), j)
+                        ListView1.Items.Add(jpgFiles(j), ImageList1.Images.Count - 1)
 
 
                         '後始末
@@ -473,6 +473,7 @@ finish:
 
         fileName1 = strPath_set & login_ID_ & "\Archive\" & MyCallsign & "_Archive.csv"
 
+        Try
         Using sr As StreamReader = New StreamReader(fileName1, System.Text.Encoding.Default)
             Do While sr.Peek() <> -1
 
@@ -498,6 +499,11 @@ finish:
             Loop
             sr.Close()
         End Using
+        Catch
+            sw.Reset()
+            Me.Enabled = True
+            Throw
+        End Try
 
         sw.Stop()
 
@@ -544,8 +550,8 @@ finish:
 
         sw.Start()
 
-        ' Only the counters restart here. The per-continent arrays keep the sizes given to them at
-        ' Load from the previous list files.
+        ' Only the counters restart here. The per-continent arrays start from the sizes given to
+        ' them at Load and grow when a continent holds more files.
         jpg_af_rec = 0
         jpg_as_rec = 0
         jpg_at_rec = 0
@@ -558,6 +564,7 @@ finish:
 
         ' Output mode creates or truncates the file, so every run rewrites all nine lists from
         ' scratch.
+        Try
         FileOpen(fileNo4, fileName4, OpenMode.Output)
 
         fileName5 = strPath_set & login_ID_ & "\jpg_kazu.txt"
@@ -631,6 +638,7 @@ finish:
                         Case "AF"
                             PrintLine(fileNo21, jpg_name)
 
+                            If jpg_af_rec > UBound(AF_jpg_list_ary) Then ReDim Preserve AF_jpg_list_ary(jpg_af_rec + 1)
                             AF_jpg_list_ary(jpg_af_rec) = jpg_name
 
                             jpg_af_rec = jpg_af_rec + 1
@@ -638,6 +646,7 @@ finish:
                         Case "AS"
                             PrintLine(fileNo22, jpg_name)
 
+                            If jpg_as_rec > UBound(AS_jpg_list_ary) Then ReDim Preserve AS_jpg_list_ary(jpg_as_rec + 1)
                             AS_jpg_list_ary(jpg_as_rec) = jpg_name
 
                             jpg_as_rec = jpg_as_rec + 1
@@ -645,6 +654,7 @@ finish:
                         Case "AT"
                             PrintLine(fileNo23, jpg_name)
 
+                            If jpg_at_rec > UBound(AT_jpg_list_ary) Then ReDim Preserve AT_jpg_list_ary(jpg_at_rec + 1)
                             AT_jpg_list_ary(jpg_at_rec) = jpg_name
 
                             jpg_at_rec = jpg_at_rec + 1
@@ -652,6 +662,7 @@ finish:
                         Case "EU"
                             PrintLine(fileNo24, jpg_name)
 
+                            If jpg_eu_rec > UBound(EU_jpg_list_ary) Then ReDim Preserve EU_jpg_list_ary(jpg_eu_rec + 1)
                             EU_jpg_list_ary(jpg_eu_rec) = jpg_name
 
                             jpg_eu_rec = jpg_eu_rec + 1
@@ -659,6 +670,7 @@ finish:
                         Case "NA"
                             PrintLine(fileNo25, jpg_name)
 
+                            If jpg_na_rec > UBound(NA_jpg_list_ary) Then ReDim Preserve NA_jpg_list_ary(jpg_na_rec + 1)
                             NA_jpg_list_ary(jpg_na_rec) = jpg_name
 
                             jpg_na_rec = jpg_na_rec + 1
@@ -666,6 +678,7 @@ finish:
                         Case "OC"
                             PrintLine(fileNo26, jpg_name)
 
+                            If jpg_oc_rec > UBound(OC_jpg_list_ary) Then ReDim Preserve OC_jpg_list_ary(jpg_oc_rec + 1)
                             OC_jpg_list_ary(jpg_oc_rec) = jpg_name
 
                             jpg_oc_rec = jpg_oc_rec + 1
@@ -673,6 +686,7 @@ finish:
                         Case "SA"
                             PrintLine(fileNo27, jpg_name)
 
+                            If jpg_sa_rec > UBound(SA_jpg_list_ary) Then ReDim Preserve SA_jpg_list_ary(jpg_sa_rec + 1)
                             SA_jpg_list_ary(jpg_sa_rec) = jpg_name
 
                             jpg_sa_rec = jpg_sa_rec + 1
@@ -708,6 +722,12 @@ finish:
         FileClose(fileNo25)
         FileClose(fileNo26)
         FileClose(fileNo27)
+        Catch
+            FileClose(fileNo4, fileNo5, fileNo21, fileNo22, fileNo23, fileNo24, fileNo25, fileNo26, fileNo27)
+            sw.Reset()
+            Me.Enabled = True
+            Throw
+        End Try
 
         Label3.Text = ""
         Label4.Text = ""
