@@ -86,8 +86,8 @@ Partial Public Class Form2
         While foundIndex3 >= 0
             ' The guard keeps the start index inside the list. A match on the last element ends
             ' the scan.
-            If foundIndex3 + 1 < Hamlog_tmp1_ary_1.Count Then
-                foundIndex3 = Hamlog_tmp1_ary_1.IndexOf(searchWord3, foundIndex3 + 1)
+            If foundIndex3 + 1 < Hamlog_tmp2_ary_1.Count Then
+                foundIndex3 = Hamlog_tmp2_ary_1.IndexOf(searchWord3, foundIndex3 + 1)
                 ffpp3 = foundIndex3
                 If foundIndex3 < 0 Then
                     Exit Sub
@@ -226,6 +226,7 @@ Partial Public Class Form2
         'Match_NG_Archive2_0.csv   の   Match_NG_recを使って、対応したHamlog_tmp1_ary_x()を表示し出し
         fileName5 = strPath_set & login_ID_ & "\" & "Match_NG_Archive2_0.csv"
         FileOpen(fileNo5, fileName5, OpenMode.Output)
+        Try
         fileName1 = strPath_set & login_ID_ & "\" & "Match_NG_Archive2.csv"
         Using sr1 As New System.IO.StreamReader(fileName1, System.Text.Encoding.Default)
             ' The first line is a header and is skipped.
@@ -291,8 +292,10 @@ Partial Public Class Form2
                 End If
             Loop
             sr1.Close()
-            FileClose(fileNo5)
         End Using
+        Finally
+            FileClose(fileNo5)
+        End Try
         Label5.Text = "終了"
     End Sub
 
@@ -304,6 +307,7 @@ Partial Public Class Form2
     Private Sub TEST2ToolStripMenuItem_sub()
         fileName6 = strPath_set & login_ID_ & "\" & "Hamlog_tmp1_ary_new2.csv"
         FileOpen(fileNo6, fileName6, OpenMode.Output)
+        Try
 
         fileName1 = strPath_set & login_ID_ & "\" & "Hamlog_tmp1_ary_new.csv"
 
@@ -341,12 +345,12 @@ Partial Public Class Form2
                         If Len(stSplit3(0)) > Len(stSplit3(1)) Then
                             Hamlog_tmp1_ary(fp, 1) = stSplit3(0) & "_" & stSplit2(1) & "_" & stSplit2(2)
                             Hamlog_tmp1_ary(fp, 8) = stSplit(1)
+                        Else
+                            ' Otherwise column 1 becomes the longer text after the "/" plus band
+                            ' and mode, and column 8 keeps the original key.
+                            Hamlog_tmp1_ary(fp, 1) = stSplit3(1) & "_" & stSplit2(1) & "_" & stSplit2(2)
+                            Hamlog_tmp1_ary(fp, 8) = stSplit(1)
                         End If
-                        ' Column 1 always ends up as the text before the first "/" plus band and
-                        ' mode. "JA1ABC/1_7MHz_CW" becomes "JA1ABC_7MHz_CW", and column 8 keeps
-                        ' the original key.
-                        Hamlog_tmp1_ary(fp, 1) = stSplit3(0) & "_" & stSplit2(1) & "_" & stSplit2(2)
-                        Hamlog_tmp1_ary(fp, 8) = stSplit(1)
                     Else
                         ' Keys without "/" are copied unchanged into column 8, so every output
                         ' line has nine fields.
@@ -368,7 +372,9 @@ Partial Public Class Form2
         Hamlog_tmp1_rec = fp - 1
 
         ProgressBar1.Value = 1
-        FileClose(fileNo6)
+        Finally
+            FileClose(fileNo6)
+        End Try
         Label5.Text = "終了"
 
         Me.Enabled = True
