@@ -22,6 +22,7 @@ Partial Public Class Form2
             PrintLine(fileNo40, "        " & hamlogpath & "　がありません。")
             MessageBox.Show(hamlogpath & "　がありません。")
             Application.Exit()
+            Exit Sub
         Else
             PrintLine(fileNo30, "         hamlogpath : " & hamlogpath)
             PrintLine(fileNo40, "         hamlogpath : " & hamlogpath)
@@ -39,6 +40,7 @@ Partial Public Class Form2
             PrintLine(fileNo40, mst_path & "　がありません。")
             MessageBox.Show(mst_path & "　がありません。")
             Application.Exit()
+            Exit Sub
         End If
         Label1.Text = ""
         Label4.Text = ""
@@ -62,6 +64,7 @@ Partial Public Class Form2
                 PrintLine(fileNo40, SourceFile & "　がありません。")
                 MessageBox.Show(SourceFile & "　がありません。")
                 Application.Exit()
+                Exit Sub
             End If
         ElseIf Archive_tuika_ari = 1 Then
             PrintLine(fileNo30, "　      Archive 追加がある時 Archive_tuika_ari = 1")
@@ -75,7 +78,7 @@ Partial Public Class Form2
             PrintLine(fileNo30, "                " & Label1.Text)
             PrintLine(fileNo40, "                " & Label4.Text)
             Application.DoEvents()
-            Dim dx0_path As String = Replace(hamlogpath, ".hdb", ".dx0")
+            Dim dx0_path As String = Path.ChangeExtension(hamlogpath, ".dx0")
             fp = MakeIndex(hamlogpath, "CALLS", dx0_path)
             ' Any positive return from MakeIndex is treated as failure.
             If fp > 0 Then
