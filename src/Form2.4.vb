@@ -194,16 +194,17 @@ Partial Public Class Form2
         Label1.Text = ""
         fileName2 = strPath_set + login_ID_ + "\Archive\" + login_ID_ + "_Archive_old.csv"
         FileOpen(fileNo2, fileName2, OpenMode.Output) '//開く
+        Try
         fileName1 = strPath_set + login_ID_ + "\Archive\" + login_ID_ + "_Archive.csv"
         ' Encoding.Default is the system ANSI code page, not Shift_JIS as in disp_csv.
-        Dim sr As New StreamReader(fileName1, Encoding.Default)
+        Using sr As New StreamReader(fileName1, Encoding.Default)
         Do Until sr.Peek() = -1
             tmp = sr.ReadLine()
             Dim Words() As String
             Dim strWord() As String = {","}
             Words = tmp.Split(strWord, StringSplitOptions.None)
             ' A line with fewer than 3 columns, or a date with fewer than 3 "-" parts, throws
-            ' here; this method has no Try, so the error goes to the caller.
+            ' here; this method has no Catch, so the error goes to the caller.
             tmp2 = Words(2)
 
             Dim Words2() As String
@@ -217,8 +218,10 @@ Partial Public Class Form2
             PrintLine(fileNo2, tmp7)
 
         Loop
-        sr.Close()
+        End Using
+        Finally
         FileClose(fileNo2) '//閉じる
+        End Try
         Label1.Refresh()
         PrintLine(fileNo30, "　 Archive_tuika_ari_sub() 　終了")
 
@@ -273,10 +276,9 @@ Partial Public Class Form2
             End If
             DataGridView1.DefaultCellStyle.Font = New Font("MSゴシック", 9)  'DataGridView1のフォントを設定
             DataGridView1.RowTemplate.HeaderCell = New dgvRowHeaderCell()
-            ' These two lines toggle visibility, so each call reverses the state left by the
-            ' previous call.
-            DataGridView1.RowHeadersVisible = Not DataGridView1.RowHeadersVisible
-            DataGridView1.ColumnHeadersVisible = Not DataGridView1.ColumnHeadersVisible
+            ' These two lines hide the row and column headers on every call.
+            DataGridView1.RowHeadersVisible = False
+            DataGridView1.ColumnHeadersVisible = False
             DataGridView1.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.None
             DataGridView1.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.None
             DataGridView1.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.DisableResizing
