@@ -57,22 +57,28 @@ Partial Public Class Form2
             PrintLine(fileNo30, fileName & "　がありません。")
         End If
         Dim update_file As String
+        Try
         Using sr As New System.IO.StreamReader(fileName, System.Text.Encoding.Default)
             fp1 = 0
-            ' Unlike Button14_1_sub, blank lines are not skipped here: every line needs at least
-            ' three comma fields, and field 2 needs two "-" parts. Otherwise indexing throws, and
-            ' this handler does not catch it.
+            ' Lines with fewer than three comma fields, or whose field 2 lacks two "-" parts, are
+            ' skipped and not written to the old-format file.
             Do While sr.Peek() <> -1
                 tmp = sr.ReadLine()
 
                 Dim sp() As String = New String() {","}
                 Dim spx() As String = tmp.Split(sp, StringSplitOptions.None)
+                If spx.Length < 3 Then
+                    Continue Do
+                End If
 
                 '2016.06.25 追加
 
                 tmp2 = spx(2)
                 Dim spj() As String = New String() {"-"}
                 Dim spxj() As String = tmp2.Split(spj, StringSplitOptions.None)
+                If spxj.Length < 3 Then
+                    Continue Do
+                End If
                 tmp3 = spxj(0)
                 tmp4 = spxj(1)
                 tmp5 = spxj(2)
@@ -95,8 +101,10 @@ Partial Public Class Form2
             sr.Close()
 
             ProgressBar1.Value = 1
-            FileClose(fileNo2)
         End Using
+        Finally
+            FileClose(fileNo2)
+        End Try
         ' The counters are reset before each run so results from an earlier run do not add up.
         Match_OK_hdb_csv2_rec = 0
         Match_NG_Archive_csv2_rec = 0
