@@ -229,11 +229,13 @@ Partial Public Class Form2
                 PrintLine(fileNo30, "")
             End Using
         Catch ex As Exception
+            FileClose(fileNo4)   'Hamlog_tmp1_ary.csv
             PrintLine(fileNo30, "Form2.vb_Button14_2_sub()" & vbCrLf & ex.Message)
 
             MessageBox.Show("Form2.vb_Button14_2_sub()" & vbCrLf & ex.Message)
 
             Application.Exit()
+            Exit Sub
         End Try
 
         Button14_2_sub_2()
@@ -381,6 +383,7 @@ Partial Public Class Form2
             End Using
 
         Catch ex As Exception
+            FileClose(fileNo5)   'Hamlog_tmp1_ary_new.csv
             PrintLine(fileNo30, "Form2.vb_Button14_sub_2()" & vbCrLf & ex.Message)
 
             MessageBox.Show("Form2.vb_Button14_sub_2()" & vbCrLf & ex.Message)
@@ -605,8 +608,8 @@ Partial Public Class Form2
             Button7.Enabled = True
         End If
 
-        ' The DB update button needs more than one record, while Button7 needs only one match.
-        If need_update_hdb_csv2_rec > 1 Then
+        ' The DB update button needs one record, as Button7 needs only one match.
+        If need_update_hdb_csv2_rec > 0 Then
 
             Button8.Enabled = True
 
