@@ -1,6 +1,8 @@
 Partial Public Class Form2
     Inherits System.Windows.Forms.Form
 
+    Private Button8_sub_failed As Boolean
+
     Private Sub read_QSL_Rcvd_Mark_csv_sub()
         Dim tmp1() As String
 
@@ -12,6 +14,7 @@ Partial Public Class Form2
             PrintLine(fileNo30, "              filename : " & fileName & "　無し")
             MsgBox(strPath & fileName + " が有りません。コピーして下さい。")
             Application.Exit()
+            Exit Sub
         End If
 
         count_file_rec_filename = fileName
@@ -137,8 +140,10 @@ Partial Public Class Form2
         PrintLine(fileNo30, "         Button8_1 ")
         'hdb  Backup 
         Button8_sub()
+        If Button8_sub_failed Then Exit Sub
 
         PrintLine(fileNo30, "         Button8_3")
+        Dim hamlog_opened As Boolean = False
         Try
             PrintLine(fileNo30, "         Button8_4")
             InitHamlogDLL()
@@ -148,6 +153,7 @@ Partial Public Class Form2
             PrintLine(fileNo30, "         Button8_6")
             '============================================================
             HamlogOpen(Th1, hamlogpath, 0)
+            hamlog_opened = True
 
             If ja_check_Remove_slash_from_callsign_hdb_fp + ja_check_Remove_slash_from_callsign_archive_fp > 0 Then
                 PrintLine(fileNo30, "         Button8_7")
@@ -159,7 +165,6 @@ Partial Public Class Form2
             End If
 
             PrintLine(fileNo30, "         Button8_8")
-            fileName1 = strPath_set & login_ID_ & "\need_update_hdb2.csv"
             If Not System.IO.File.Exists(fileName1) Then
                 PrintLine(fileNo30, fileName1 & "　がありません。")
                 MsgBox(strPath & fileName1 & " が有りません。")
@@ -215,6 +220,7 @@ Partial Public Class Form2
             HamlogClose(Th1, 0)
             SetDbsShare(0)
             DoneHamlogDLL()
+            hamlog_opened = False
 
             PrintLine(fileNo30, "         Button8_9")
 
@@ -306,6 +312,11 @@ Partial Public Class Form2
 
         Catch ex As Exception
             PrintLine(fileNo30, "Form2.vb" & "_Button8_Click()" & vbCrLf & ex.Message)
+            If hamlog_opened Then
+                HamlogClose(Th1, 0)
+                SetDbsShare(0)
+                DoneHamlogDLL()
+            End If
 
             MessageBox.Show("Form2.vb" & "_Button8_Click()" & vbCrLf & ex.Message)
             Application.Exit()
@@ -317,6 +328,7 @@ Partial Public Class Form2
 
         PrintLine(fileNo30, "         Private Sub Button8_sub()")
         PrintLine(fileNo30, "         Button8_2 ")
+        Button8_sub_failed = False
         Try
 
             ' Backup  ディレクトリの作成
@@ -350,6 +362,7 @@ Partial Public Class Form2
             System.IO.File.Copy(Original_img_filename, backup_img_filename, True)
 
         Catch ex As Exception
+            Button8_sub_failed = True
             MessageBox.Show("Form2.vb" & "_Button8_sub()" & vbCrLf & ex.Message)
             Application.Exit()
         End Try
@@ -483,6 +496,8 @@ Partial Public Class Form2
 
         Catch ex As Exception
             PrintLine(fileNo30, "Form2.vb" & "_make_need_update_hdb2_new_csv_sub()" & vbCrLf & ex.Message)
+            FileClose(fileNo6)
+            FileClose(fileNo5)
 
             MessageBox.Show("Form2.vb" & "_make_need_update_hdb2_new_csv_sub()" & vbCrLf & ex.Message)
             Application.Exit()
