@@ -62,6 +62,7 @@ Partial Public Class Form3
                     sw0.Write(TextBox1.Text)
                 End Using
             Catch ex As Exception
+                Throw
             End Try
 
             tmp_NO = 0
@@ -195,6 +196,7 @@ Partial Public Class Form3
                                 tmp = Trim(Str(0))
                                 buf2 = tmp
                                 sw2.WriteLine(tmp)
+                                fp2 = 1
                             End If
 
                             If Trim(tmp) <> "" And fp2 = 0 Then
