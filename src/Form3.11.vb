@@ -68,6 +68,7 @@ Partial Public Class Form3
                     sw.Write(TextBox1.Text)
                 End Using
             Catch ex As Exception
+                Throw
             End Try
 
             Dim sp As Integer
@@ -78,7 +79,7 @@ Partial Public Class Form3
                 PrintLine(fileNo30, "              fileName12 : " + fileName12 + "　無し")
             End If
 
-            Dim sr1 As StreamReader = New System.IO.StreamReader( _
+            Using sr1 As StreamReader = New System.IO.StreamReader( _
         fileName12, System.Text.Encoding.Default)
 
             fileName13 = Replace(fileName12, ".htm_0", "_0.txt")
@@ -303,6 +304,7 @@ Partial Public Class Form3
 
                 sr1.Close()
 
+            End Using
             End Using
 
         Catch ex As Exception
