@@ -107,19 +107,19 @@ Partial Public Class Form3
 
                         ' skip_str_ary must be set before this runs, or Count fails. Each entry's
                         ' first comma field is tested as a substring of the selector path.
+                        np = 0
                         For i = 0 To skip_str_ary.Count - 1
                             Dim szWork() As String = {","}
                             Dim tx() As String
                             tx = skip_str_ary(i).Split(szWork, StringSplitOptions.None)
 
-                            np = 0
                             If InStr(fileName4, tx(0)) > 0 Then
                                 np = np + 1
                             End If
                         Next
 
-                        ' The selector file is read only when np is still 0.
-                        If np = 0 Then
+                        ' The selector file is read only when it exists and np is still 0.
+                        If np = 0 And File.Exists(fileName4) Then
 
                             Dim sr4 As New System.IO.StreamReader(fileName4, System.Text.Encoding.Default)
 
@@ -488,6 +488,7 @@ Partial Public Class Form3
 
                                         ElseIf InStr(ttmp2, "MaileQSL.cfm") > 0 Then
 
+                                            MaileQSL_cfm_str = ttmp2
                                             ttmp13 = ttmp13 & MaileQSL_cfm_str
 
                                         Else
@@ -551,9 +552,9 @@ Partial Public Class Form3
 
                             sr4.Close()
 
-                            FileClose(fileNo16)
-
                         End If
+
+                        FileClose(fileNo16)
 
                     End Using
                 End Using
@@ -615,7 +616,7 @@ Partial Public Class Form3
             Dim Column_w As Integer() = {60, 100, 80, 40, 40, 40, 100, 40, 120, 30, 30, 30, 30, 0}
             Column_w(8) = .Width - 640
             For i = 0 To DataGridView2.Columns.Count - 1
-                DataGridView2.Columns(i).Width = Column_w(i)
+                DataGridView2.Columns(i).Width = Math.Max(Column_w(i), DataGridView2.Columns(i).MinimumWidth)
             Next
 
             Me.DataGridView1.Height = .Height
