@@ -106,6 +106,14 @@ Partial Public Class Form3
 
         ' 解析
         fileName8 = strPath_set & login_ID_ & "\Archive\" & login_ID_ & "_Archive.csv"
+        fileName4 = strPath_set & login_ID_ & "\Archive\Archive_Selector.csv"
+        If System.IO.File.Exists(fileName4) = False Then
+            PrintLine(fileNo30, "              fileName4 : " & fileName4 & "　無し")
+            If new_add_Archive_Selector_csv_flag = 1 Then
+                FileClose(fileNo5)
+            End If
+            Throw New System.IO.FileNotFoundException(fileName4, fileName4)
+        End If
         ' False overwrites the whole archive file on every run. Encoding.Default is the system
         ' ANSI code page.
         Using sw1 As New System.IO.StreamWriter(fileName8, False, System.Text.Encoding.Default)
@@ -129,8 +137,8 @@ Partial Public Class Form3
                         If System.IO.File.Exists(fileName4) = False Then
                             PrintLine(fileNo30, "              fileName4 : " & fileName4 & "　無し")
                         End If
-                        ' A missing selector file is only logged above. The StreamReader
-                        ' constructor then throws, and nothing in this method catches it.
+                        ' A missing selector file is logged and thrown before the archive
+                        ' file is opened.
                         Using sr1 As New System.IO.StreamReader(fileName4, System.Text.Encoding.Default)
                             ffp2 = 1
                             Do Until sr1.Peek() = -1
@@ -175,6 +183,10 @@ Partial Public Class Form3
                                         ttmp2 = sr2.ReadLine()
                                         If InStr(ttmp2, "DisplayeQSL.cfm") > 0 Then
                                             tmp11 = ttmp2
+                                        End If
+
+                                        If InStr(ttmp2, "MaileQSL.cfm") > 0 Then
+                                            tmp15 = ttmp2
                                         End If
 
                                         If InStr(ttmp2, "PaideQSLPage.cfm") > 0 Then
@@ -343,7 +355,7 @@ Partial Public Class Form3
                                             Mode = Trim(Mode)
                                         End If
 
-                                        If InStr(UCase(ttmp6), "(SAT)") > 0 Then
+                                        If InStr(UCase(ttmp6), "(SAT") > 0 Then
                                             Mode = Replace(Mode, "MODE", "")
                                             Mode = Replace(Mode, "J", "")
                                             Mode = Replace(Mode, "<BR>", "")
