@@ -227,7 +227,7 @@ Partial Public Class Form3
 
         Me.Enabled = True
 
-        fileName1 = strPath & login_ID_ & "\Archive\" & "Archive.csv"
+        fileName1 = strPath & login_ID_ & "\Archive\" & login_ID_ & "_Archive.csv"
         count_file_rec_filename = fileName1
         count_file_rec_sub()
 
