@@ -62,7 +62,7 @@ Partial Public Class Form3
 					Else
 						PrintLine(fileNo30, "      項目数不足： " & tmp)
 						PrintLine(fileNo30, "          " & fp3.ToString() & " / 12")
-						fp6 = fp6
+						fp6 += 1
 					End If
 				Loop
 				sr7.Close()   '読み込みストリームを閉じる
@@ -104,10 +104,8 @@ Partial Public Class Form3
 					' keeps its subfolder in buf and cannot equal a bare file name.
 					buf = Replace(FolderName_ary(fileIdx), strPath_htm_jpg & login_ID_ & "\jpg\", "")
 					If tmp = buf Then	' ファイル名が一致するものがあった
-						' The mark goes on the row whose index is the record number in column 0,
-						' minus one, not on row rec. Column 0 must therefore hold 1-based numbers
-						' that match the row order.
-						Archive_all_csv_ary(fp1 - 1, 11) = "*"
+						' The mark goes on row rec, the record whose file name matched.
+						Archive_all_csv_ary(rec, 11) = "*"
 						Exit For
 					End If
 				Next
@@ -131,6 +129,7 @@ Partial Public Class Form3
 			PrintLine(fileNo30, "Form3.vb_set_jpg_gotmark_sub()" & vbCrLf & ex.Message)
 			MessageBox.Show("Form3.vb_set_jpg_gotmark_sub()" & vbCrLf & ex.Message)
 			Application.Exit()
+			End
 		End Try
 	End Sub
 
@@ -261,6 +260,7 @@ Partial Public Class Form3
 					If System.IO.File.Exists(fileName4) = False Then
 						PrintLine(fileNo30, "              fileName4 : " & fileName4 & "　無し")
 					End If
+					Dim sel_rec As Integer = System.IO.File.ReadAllLines(fileName4).Length
 					Using sr3 As New System.IO.StreamReader(fileName4, System.Text.Encoding.Default)
 						ffp2 = 1
 						Do While sr3.Peek() >= 0
@@ -273,9 +273,8 @@ Partial Public Class Form3
 
 							fileName5 = strPath_htm_jpg & login_ID_ & "\htm\" & stArray(0) & "_0.txt"	' 対象 年月htmlファイル名
 
-							' The total shown is whatever count_file_rec holds from the last
-							' GetLinesOfTextFile call, not the number of selector rows.
-							Label4.Text = ffp2.ToString & " / " & count_file_rec.ToString & "   " & stArray(0) & " : " & stArray(2)	'進捗表示
+							' The total shown is the number of selector rows.
+							Label4.Text = ffp2.ToString & " / " & sel_rec.ToString & "   " & stArray(0) & " : " & stArray(2)	'進捗表示
 							Label4.Refresh()
 							spp0 = stArray(0)
 							spp2 = stArray(2)
@@ -499,7 +498,7 @@ Partial Public Class Form3
 				jpg_set_rec = ttmp			'	No
 				ttmp = Trim(ttmp)
 				tmp1 = DataGridView2.Rows(row).Cells(11).Value.ToString    '　jpg
-				If tmp1 = "" Then
+				If Trim(tmp1) = "" Then
 					' The header row has "jpg" in cell 11, so it is never counted. Only rows with
 					' an empty jpg cell whose No lies in the start to end range are counted.
 					If Val(ttmp1) <= Val(ttmp) And Val(ttmp) <= Val(ttmp2) Then
