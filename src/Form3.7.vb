@@ -55,6 +55,7 @@ Partial Public Class Form3
 
                         Dim tmps3() As String = Split(ttmp, ",")
                         tmp_set_rec = Trim(tmps3(0))
+                        If Val(tmp_set_rec) <> Val(jpg_set_rec) Then GoTo Line_06
 
                         ' The record number in field 0 is 1-based and maps to grid row recno - 1.
                         ' A record number of 0 or a non-numeric one gives row -1, which throws.
@@ -191,8 +192,8 @@ Partial Public Class Form3
 
                                             Application.DoEvents()
                                         End While
-                                        sr7.Close() ' ファイルクローズ
                                     End If
+                                    sr7.Close() ' ファイルクローズ
                                 End If
 
                             End If
@@ -478,8 +479,8 @@ Line_10:
 
                                         Application.DoEvents()
                                     End While
-                                    sr7.Close() ' ファイルクローズ
                                 End If
+                                sr7.Close() ' ファイルクローズ
 
                             End If
 
