@@ -212,6 +212,10 @@ Partial Public Class Form3
                         PrintLine(fileNo30, "              fileName2 : " & fileName2 & "　無し")
                     End If
 
+                    If ret <> 0 Or System.IO.File.Exists(fileName2) = False Then
+                        GoTo Button17_sub_3_1_go_next
+                    End If
+
                     Using sR2 As New System.IO.StreamReader(fileName2, System.Text.Encoding.Default)
 
                         ' URLDownloadToFile returns 0 on success. On any other value the page is
@@ -418,6 +422,8 @@ Button17_sub_3_1_go_next:
         buf1 = Trim(buf1)
         disp_jpg_name2 = strPath_htm_jpg & login_ID_ & "\jpg\" & buf1 & "_" & buf2 & "_" & buf3 & "_" & buf4 & "_" & buf5 & ".jpg"    '2024.4.18
 
+        disp_jpg_name = ""
+
         If System.IO.File.Exists(disp_jpg_name1) Then
 
             disp_jpg_name = disp_jpg_name1
@@ -431,7 +437,7 @@ Button17_sub_3_1_go_next:
         End If
 
 
-        If System.IO.File.Exists(disp_jpg_name2) Then
+        If System.IO.File.Exists(disp_jpg_name1) Or System.IO.File.Exists(disp_jpg_name2) Then
 
             Dim fm8 = New Form8()
             fm8.ShowDialog(CType(Me, System.Windows.Forms.IWin32Window))
@@ -456,10 +462,12 @@ Button17_sub_3_1_go_next:
             f4.Dispose()
 
 
-            DataGridView2.Item(11, jpg_fp).Value = "*"
-            Archive_all_csv_ary(jpg_fp, 11) = "*"
+            If System.IO.File.Exists(disp_jpg_name1) Or System.IO.File.Exists(disp_jpg_name2) Then
+                DataGridView2.Item(11, jpg_fp).Value = "*"
+                Archive_all_csv_ary(jpg_fp - 1, 11) = "*"
 
-            set_jpg_gotmark_sub()
+                set_jpg_gotmark_sub()
+            End If
 
 DataGridView2_CellContentClick_NG:
 
