@@ -45,9 +45,9 @@ Partial Public Class Form3
         disp_mycall_Archive_csv_sub()
 
         count_file_rec_filename = strPath_htm_jpg + login_ID_ + "\Archive\new_add_Archive.csv"
-        ' The count only runs when the file exists under strPath_set. Otherwise count_file_rec
+        ' The count only runs when the file exists under strPath_htm_jpg. Otherwise count_file_rec
         ' keeps its earlier value.
-        If System.IO.File.Exists(strPath_set + login_ID_ + "\Archive\new_add_Archive.csv") Then
+        If System.IO.File.Exists(count_file_rec_filename) Then
             count_file_rec_sub()
             new_add_Archive_csv_rec = count_file_rec
             new_add_Archive_csv2_rec = count_file_rec
