@@ -128,6 +128,7 @@ Public Class Form4
 
         Call save_posi_Form()
 
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = Nothing 'ver 19M
     End Sub
 
@@ -370,9 +371,9 @@ Public Class Form4
 
                         Loop
 
-                        sr2.Close()
-
                     End If
+
+                    sr2.Close()
 
                 End If
 
