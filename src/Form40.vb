@@ -46,7 +46,13 @@ Public Class Form40
 
 
         fileName1 = strPath & "202012.adi"
-        Dim sr As New StreamReader(fileName1, System.Text.Encoding.Default)
+        Dim sr As StreamReader = Nothing
+        Try
+            sr = New StreamReader(fileName1, System.Text.Encoding.Default)
+        Catch
+            FileClose(fileNo2, fileNo3, fileNo4)
+            Throw
+        End Try
         fp = 0
         fp6 = 0
 
@@ -65,15 +71,14 @@ Public Class Form40
                         Dim tmp1 As String() = Split(tmp0(fp1), ">")
                         tmp1(0) = Replace(tmp1(0), "BAND:", "")
                         tmp2 = tmp1(1)
-                        ' The file keeps the value as written, while the list box stores it in
-                        ' upper case. The tally below compares file lines with the list entries,
-                        ' so only values already in upper case are counted.
-                        PrintLine(fileNo2, tmp1(1))
+                        ' The file keeps the value in upper case, as the list box does. The tally
+                        ' below compares file lines with the list entries.
+                        PrintLine(fileNo2, UCase(tmp1(1)))
                         ListBox1.Items.Add(UCase(tmp1(1)))
 
                     End If
 
-                    If InStr(tmp0(fp1), "MODE:") > 0 Then
+                    If InStr(tmp0(fp1), "MODE:") = 1 Then
                         Dim tmp1 As String() = Split(tmp0(fp1), ">")
                         tmp1(0) = Replace(tmp1(0), "MODE:", "")
                         tmp3 = tmp1(1)
@@ -283,6 +288,10 @@ Public Class Form40
         Label1.Text = ""
 
         get_set_yymm_html_sub()
+        If Ret <> 0 Then
+            Label1.Text = "Error " & Ret.ToString
+            Return
+        End If
 
 
         Label1.Text = "終了"
@@ -319,6 +328,7 @@ Public Class Form40
 
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         Label1.Text = ""
+        fileName13 = strPath & login_ID_ & "\htm\" & set_yyyy & "_" & set_mm & "_0.txt"
         make_yymm_html_to_txt_sub()
         Label1.Text = "終了"
 
@@ -439,7 +449,7 @@ Public Class Form40
 
     ''' <summary>
     ''' This turns one saved day page into record lines and appends them to fileName13. fileName13
-    ''' must already name the month file; only Button5_Click sets it.
+    ''' must already name the month file; Button3_Click and Button5_Click set it.
     ''' </summary>
     Private Sub make_yymm_html_to_txt_sub()
 
@@ -720,12 +730,13 @@ Public Class Form40
             Application.DoEvents()
         End While
 
-        ' This writes the trailer for the last record. It runs even when the page held no
-        ' QSLIDLine, so an empty or unreadable day still appends the three lines AG=, RC_R= and
-        ' RC_C=.
-        PrintLine(fileNo13, ag_str)
-        PrintLine(fileNo13, rc_r_str)
-        PrintLine(fileNo13, rc_c_str)
+        ' This writes the trailer for the last record. It is skipped when the page held no
+        ' QSLIDLine, so an empty or unreadable day appends nothing.
+        If QSLIDLine_fp > 0 Then
+            PrintLine(fileNo13, ag_str)
+            PrintLine(fileNo13, rc_r_str)
+            PrintLine(fileNo13, rc_c_str)
+        End If
         FileClose(fileNo13)
 
         sr3.Close()
@@ -753,6 +764,7 @@ Public Class Form40
             fileName16 = strPath & login_ID_ & "\jpg\" & "Archive_tuika_jpg_url.txt"
 
             ' Output mode empties this file each run.
+            FileClose(fileNo16)
             FileOpen(fileNo16, fileName16, OpenMode.Output)
 
             Using sw2 As StreamWriter = New StreamWriter(fileName2, False, System.Text.Encoding.Default)
@@ -773,7 +785,7 @@ Public Class Form40
 
                         End If
 
-                        Dim sr9 As New StreamReader(fileName4, System.Text.Encoding.Default)
+                        Using sr9 As New StreamReader(fileName4, System.Text.Encoding.Default)
 
 
                         ffp2 = 1
@@ -819,7 +831,7 @@ Public Class Form40
 
                             Else
 
-                                Dim sr10A As New StreamReader(fileName5, System.Text.Encoding.Default)
+                                Using sr10A As New StreamReader(fileName5, System.Text.Encoding.Default)
 
                                 fp2 = 1
                                 QSLling = 0
@@ -1025,7 +1037,7 @@ Public Class Form40
                                     End If
 
 
-                                    If InStr(UCase(ttmp6), "(SAT)") > 0 Then
+                                    If InStr(UCase(ttmp6), "(SAT") > 0 Then
 
                                         Mode = Replace(Mode, "MODE", "")
                                         Mode = Replace(Mode, "J", "")
@@ -1105,6 +1117,7 @@ Public Class Form40
 
                                 End While
                                 sr10A.Close()
+                                End Using
 
                             End If
 
@@ -1114,6 +1127,7 @@ Public Class Form40
                         End While
 
                         sr9.Close()
+                        End Using
 
                         FileClose(fileNo16)
 
