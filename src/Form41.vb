@@ -139,10 +139,10 @@ Public Class Form41
         tmp_jst_hm(2) = 0
         'DateTime型に変換
         dt1 = New DateTime(tmp_jst_y(0), tmp_jst_y(1), tmp_jst_y(2), tmp_jst_hm(0), tmp_jst_hm(1), tmp_jst_hm(2))
-        ' ToUniversalTime treats dt1 as the PC's local time, so this is a JST to UTC conversion
-        ' only when Windows is set to a UTC+9 zone. For example, 2005/01/01 08:30 becomes
+        ' JST is a fixed nine hours ahead of UTC, so nine hours are subtracted whatever zone
+        ' Windows is set to. For example, 2005/01/01 08:30 becomes
         ' 2004/12/31 23:30, which moves the contact to the previous day.
-        dt2 = dt1.ToUniversalTime
+        dt2 = dt1.AddHours(-9)
 
         ymd_utc = Format(dt2, "yyyy/MM/dd")
         hhmm_utc = Format(dt2, "HHmm")
