@@ -118,6 +118,7 @@ Public Class Form44
 
         fileName4 = strPath_set & login_ID_ & "\Match_NG_Archive_csv2_Check.txt"
         FileOpen(fileNo4, fileName4, OpenMode.Output)
+        Try
         PrintLine(fileNo4, "  # 付きは eQSL.cc 側のデータ　、 # 無しは Hamlog.hdb 側のデータ　、 設定許容誤差： ±" & Allowable_range_of_time_error)
         PrintLine(fileNo4, "-------------------------------------------------------------------------------------")
 
@@ -181,7 +182,9 @@ Public Class Form44
       
         Next
 
+        Finally
         FileClose(fileNo4)
+        End Try
 
         ProgressBar1.Value = 1
         Application.DoEvents()
@@ -372,6 +375,7 @@ continue_s3:
        
         fileName1 = strPath_set & login_ID_ & "\Hamlog_tmp1_ary_new.csv"
         If IO.File.Exists(fileName1) = False Then
+            Exit Sub
         End If
 
         count_file_rec_filename = fileName1
@@ -385,6 +389,7 @@ continue_s3:
         Hamlog_tmp1_rec = 0
 
         Dim sr As New StreamReader(fileName1, Encoding.Default)
+        Try
         fp = 0
         Do While (sr.Peek() <> -1)
             ttmp = sr.ReadLine()
@@ -424,7 +429,9 @@ continue_s3:
 
 continue_d9:
         Loop
+        Finally
         sr.Close()
+        End Try
         ' This is the index of the last row, not the count.
         Hamlog_tmp1_rec = fp - 1
         ProgressBar1.Value = 1
@@ -520,7 +527,7 @@ continue_ff1:
         ffp = 0
 
         searchWord2 = a_key
-        foundIndex2 = Hamlog_tmp2_ary_1.IndexOf(searchWord2)
+        foundIndex2 = Hamlog_tmp1_ary_1.IndexOf(searchWord2)
         ffpp2 = foundIndex2
 
         If foundIndex2 >= 0 Then
@@ -536,8 +543,8 @@ continue_ff1:
         Do While foundIndex2 >= 0
 
             ' The search stops once the match was the final entry.
-            If foundIndex2 + 1 < Hamlog_tmp2_ary_1.Count Then
-                foundIndex2 = Hamlog_tmp2_ary_1.IndexOf(searchWord2, foundIndex2 + 1)
+            If foundIndex2 + 1 < Hamlog_tmp1_ary_1.Count Then
+                foundIndex2 = Hamlog_tmp1_ary_1.IndexOf(searchWord2, foundIndex2 + 1)
                 ffpp2 = foundIndex2
 
                 ' This reset makes the "#" eQSL line print again under each further log match, not
@@ -561,8 +568,8 @@ continue_ff1:
     Private Sub Match_NG_check2_shori_sub_2()
         Dim ss As String
 
-        buf0 = Hamlog_tmp2_ary_0.Item(ffpp2)
-        h_key = Hamlog_tmp2_ary_1.Item(ffpp2)
+        buf0 = Hamlog_tmp1_ary_0.Item(ffpp2)
+        h_key = Hamlog_tmp1_ary_1.Item(ffpp2)
 
         ' Log keys without "_" are skipped and print neither line. A key with fewer than three
         ' parts still throws at F(2).
@@ -578,11 +585,11 @@ continue_ff1:
             h_mode = F(2)
             h_mode = Strings.Left(h_mode & repeatedString, 6)
 
-            buf2 = Hamlog_tmp2_ary_2(ffpp2)
-            buf3 = Hamlog_tmp2_ary_3(ffpp2)
-            buf4 = Hamlog_tmp2_ary_4(ffpp2)
-            buf5 = Hamlog_tmp2_ary_5(ffpp2)
-            buf6 = Hamlog_tmp2_ary_6(ffpp2)
+            buf2 = Hamlog_tmp1_ary_2(ffpp2)
+            buf3 = Hamlog_tmp1_ary_3(ffpp2)
+            buf4 = Hamlog_tmp1_ary_4(ffpp2)
+            buf5 = Hamlog_tmp1_ary_5(ffpp2)
+            buf6 = Hamlog_tmp1_ary_6(ffpp2)
 
             ' Two-digit years pivot at 50: 51 to 99 become 19xx, and 00 to 50 become 20xx.
             If Val(Strings.Left(buf2, 2)) > 50 Then
