@@ -32,6 +32,7 @@ Public Class Form45
         Try
             '読み込み
             Dim CsvDatas = ReadCsv(fileName1, False, False)
+            If CsvDatas Is Nothing Then Exit Try
             Dim rec_count As Integer = 1
             Dim buf As String = ""
             For Each lines As String() In CsvDatas
@@ -44,17 +45,17 @@ Public Class Form45
                     buf = buf & line & ","
                 Next
                 buf = buf & vbCrLf
+                rec_count = rec_count + 1
             Next
-            rec_count = rec_count + 1
             ProgressBar1.Value = 1
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
         Label1.Text = "終了"
         sw.Stop()
-        ' Minutes is only the minutes part, so hours are dropped, and milliseconds can print three
-        ' digits. For example, 65.042 s shows as "01:05:42".
-        lbuf = sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & ":" & sw.Elapsed.Milliseconds.ToString("00")
+        ' Whole hours, minutes, seconds and three-digit milliseconds. For example, 65.042 s shows as
+        ' "00:01:05.042".
+        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
         Label3.Text = "所要時間 : " & lbuf
         Label3.ForeColor = System.Drawing.Color.Green
         Label3.Refresh()
@@ -133,7 +134,7 @@ Public Class Form45
                 ' 1セルずつ処理を行う
                 For Each cell As String In row
                     ' 改行コードの置換
-                    cell = cell.Replace(vbCrLf, "n")
+                    cell = cell.Replace(vbCrLf, "\n")
                     ' 半角スペースをアンダースコアに置換
                     cell = cell.Replace(" ", "_")
                     ' 読み込んだデータをタブ区切りでコンソール出力する
@@ -148,9 +149,9 @@ Public Class Form45
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
         fileName1 = "C:\eQSL2Thw_102_SYSAVIK_FULL\LogList.csv"
 
-        ' Module1.fileName1 is the same field set just above. ReadAllLines does not use Shift_JIS,
-        ' so Japanese text may not decode as in the other readers.
-        Dim lines As String() = System.IO.File.ReadAllLines(Module1.fileName1)
+        ' Module1.fileName1 is the same field set just above. ReadAllLines uses Shift_JIS, so
+        ' Japanese text decodes as in the other readers.
+        Dim lines As String() = System.IO.File.ReadAllLines(Module1.fileName1, System.Text.Encoding.GetEncoding("Shift_JIS"))
         Label1.Text = String.Join(vbCrLf, lines)
     End Sub
 
@@ -241,10 +242,9 @@ Public Class Form45
 
         ' 4. 2次元配列
         Dim row As Integer = csvDatas_Array.GetLength(0) - 1
-        ' The column count comes from the first row only. A longer later row throws
-        ' IndexOutOfRangeException below, and shorter rows leave Nothing in their extra cells. An
-        ' empty file fails here because there is no row 0.
-        Dim col As Integer = csvDatas_Array(0).Length - 1
+        ' The column count comes from the longest row, and shorter rows leave Nothing in their
+        ' extra cells. An empty file gives an empty array.
+        Dim col As Integer = csvDatas_Array.Select(Function(r) r.Length).DefaultIfEmpty(0).Max() - 1
         ' VB array sizes are upper bounds, not counts. For example, 100 rows of 12 fields gives
         ' (99, 11).
         Dim csvDatas_2dArray(row, col) As String
@@ -279,7 +279,7 @@ Public Class Form45
         Dim csvDatas As New ArrayList()
 
         ' Code page 932 is Shift_JIS, the same encoding ReadCsv uses.
-        Dim parser As New FileIO.TextFieldParser(csvFileName, System.Text.Encoding.GetEncoding(932))
+        Using parser As New FileIO.TextFieldParser(csvFileName, System.Text.Encoding.GetEncoding(932))
         parser.TextFieldType = FileIO.FieldType.Delimited
         parser.Delimiters = {","}
         parser.HasFieldsEnclosedInQuotes = True
@@ -290,6 +290,7 @@ Public Class Form45
             csvDatas.Add(csvLine)
         End While
         parser.Close()
+        End Using
 
         Return csvDatas
 
@@ -304,7 +305,7 @@ Public Class Form45
 
         Dim csvDatas As New List(Of String())
 
-        Dim parser As New FileIO.TextFieldParser(csvFileName, System.Text.Encoding.GetEncoding(932))
+        Using parser As New FileIO.TextFieldParser(csvFileName, System.Text.Encoding.GetEncoding(932))
         parser.TextFieldType = FileIO.FieldType.Delimited
         parser.Delimiters = {","}
         parser.HasFieldsEnclosedInQuotes = True
@@ -315,6 +316,7 @@ Public Class Form45
             csvDatas.Add(csvLine)
         End While
         parser.Close()
+        End Using
 
         Return csvDatas
 
@@ -330,7 +332,7 @@ Public Class Form45
         Dim csvDatas_List As New List(Of String())
         Dim csvDatas_Array As String()()
 
-        Dim parser As New FileIO.TextFieldParser(csvFileName, System.Text.Encoding.GetEncoding(932))
+        Using parser As New FileIO.TextFieldParser(csvFileName, System.Text.Encoding.GetEncoding(932))
         parser.TextFieldType = FileIO.FieldType.Delimited
         parser.Delimiters = {","}
         parser.HasFieldsEnclosedInQuotes = True
@@ -341,6 +343,7 @@ Public Class Form45
             csvDatas_List.Add(csvLine)
         End While
         parser.Close()
+        End Using
 
         ' ToArray copies the rows into an array of exact length.
         csvDatas_Array = csvDatas_List.ToArray()
