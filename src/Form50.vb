@@ -53,12 +53,13 @@ Public Class Form50
     ''' <remarks></remarks>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Button1_sub_1()
+        If Ret <> 0 Then Exit Sub
         Button1_sub_2()
         Button1_sub_3()
     End Sub
     Private Sub Button1_sub_1()
         ''--- URLよりHTMLをダウンロード
-        sw.Start()
+        sw.Restart()
         Label1.Text = ""
         saveFileName = strPath & "InBoxAchive_data.html"
         downLoadFile = "https://www.eqsl.cc/QSLCard/DownloadInBox.cfm"
@@ -75,6 +76,7 @@ Public Class Form50
         fileName1 = strPath & "InBoxAchive_data.html"
         fileName2 = strPath & "InBoxAchive_data_1.txt"
         FileOpen(fileNo2, fileName2, OpenMode.Output)
+        Try
         Dim st As New IO.StreamReader(fileName1, System.Text.Encoding.UTF8)
         Do Until st.Peek() = -1
             tmp = st.ReadLine()
@@ -102,7 +104,9 @@ Public Class Form50
             End If
         Loop
         st.Close()
+        Finally
         FileClose(fileNo2)
+        End Try
 
 
     End Sub
@@ -256,6 +260,7 @@ Public Class Form50
         fileName1 = strPath & "old\ADI_file.adi"
         fileName2 = strPath & "old\ADI_file_key.txt"
         FileOpen(fileNo2, fileName2, OpenMode.Output)
+        Try
         Dim st As New IO.StreamReader(fileName1, System.Text.Encoding.Default)
         Do Until st.Peek() = -1
             tmp = st.ReadLine()
@@ -277,7 +282,9 @@ Public Class Form50
             End If
         Loop
         st.Close()
+        Finally
         FileClose(fileNo2)
+        End Try
         sw.Stop()
         lbuf = sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & ":" & sw.Elapsed.Milliseconds.ToString("00")
         Label2.Text = "所要時間 : " & lbuf
@@ -390,9 +397,9 @@ Public Class Form50
             ElseIf InStr("<" & buf, "<time_on:6") > 0 Or InStr("<" & buf, "<TIME_ON:6") > 0 Then
                 hhmm_adi = Strings.Left(buf_ary(1), 4)
             ElseIf InStr("<" & buf, "qso_date_off:8") > 0 Or InStr("<" & buf, "QSO_DATE_OFF:8") > 0 Then
-                ymd_adi = buf_ary(1)
+                ' The end date is matched but not kept, so ymd_adi holds the start date.
             ElseIf InStr("<" & buf, "<time_off:6") > 0 Or InStr("<" & buf, "<TIME_OFF:6") > 0 Then
-                hhmm_adi = Strings.Left(buf_ary(1), 4)
+                ' The end time is matched but not kept, so hhmm_adi holds the start time.
             ElseIf InStr("<" & buf, "<band:") > 0 Or InStr("<" & buf, "<BAND:") > 0 Then
                 band_adi = buf_ary(1)
             ElseIf InStr("<" & buf, "<freq:") > 0 Or InStr("<" & buf, "<FREQ:") > 0 Then
@@ -621,12 +628,11 @@ Public Class Form50
         fileName1 = strPath & "new\ADI_file.adi"
         fileName2 = strPath & "InBox_Archive\Archive.csv"
         FileOpen(fileNo2, fileName2, OpenMode.Output)
+        Try
         Dim st As New IO.StreamReader(fileName1, System.Text.Encoding.Default)
         ffp = 0
         Do Until st.Peek() = -1
-            tmp = st.ReadLine
-            ' Two lines are read per pass and only the second is examined. A record on an
-            ' odd-numbered line is never written.
+            ' One line is read per pass, and blank lines are passed over below.
             tmp = st.ReadLine
             If Not Trim(tmp) = "" Then ''--- 次行をスキップ
                 If InStr(tmp, "<CALL:") > 0 Then
@@ -699,7 +705,9 @@ Public Class Form50
             End If
         Loop
         st.Close()
+        Finally
         FileClose(fileNo2)
+        End Try
         sw.Stop()
         lbuf = sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & ":" & sw.Elapsed.Milliseconds.ToString("00")
         Label2.Text = "所要時間 : " & lbuf
