@@ -372,8 +372,8 @@ Public Class Form51
                 Continue While
             End If
 
-            ' Only lines containing an upper-case "<CALL:" are used.
-            If (InStr(tmp, "<CALL:") <= 0) Then
+            ' Only lines containing a "<CALL:" tag, in any letter case, are used.
+            If (InStr(UCase(tmp), "<CALL:") <= 0) Then
                 Continue While
             End If
 
@@ -541,8 +541,7 @@ Public Class Form51
 
                 dx_c = Module2.hdb_dat(16)
 
-                ' There is no Case Else, so a frequency outside every range leaves band_c at the
-                ' previous record's value.
+                ' A frequency outside every range leaves band_c empty.
                 Call freq_to_band_sub()
 
                 qsl_c = Trim(qsl_c)
@@ -580,8 +579,8 @@ Public Class Form51
                 ' This key has the form call_band_mode, for example "JA1AA_20M_CW". The band
                 ' labels from freq_to_band_sub use the same upper-case spelling as the ADIF BAND
                 ' values, which are upper-cased when read.
-                Hamlog_CallBandMode_key_ary.Add(get_Entity.thw_call & "_" & band_c & "_" & mode_c)
-                PrintLine(fileNo3, get_Entity.thw_call & "_" & band_c & "_" & mode_c)
+                Hamlog_CallBandMode_key_ary.Add(buf0 & "_" & band_c & "_" & mode_c)
+                PrintLine(fileNo3, buf0 & "_" & band_c & "_" & mode_c)
 
                 buf1 = Replace(ymd_utc, "/", "")
                 buf2 = Replace(hhmm_utc, ":", "")
@@ -664,6 +663,8 @@ Public Class Form51
                 band_c = "13CM"
             Case 5650 To 5850
                 band_c = "6CM"
+            Case Else
+                band_c = ""
 
         End Select
 
@@ -757,11 +758,8 @@ Public Class Form51
         ffp = 0
 
         While sr.Peek() <> -1
-            ' Each pass reads two lines and keeps only the second, so the first line of every pair
-            ' is never examined. At the end of an odd-length file the second ReadLine gives
-            ' Nothing, which Trim turns into "", and the pass is skipped.
-            tmp = sr.ReadLine()
-
+            ' Each pass reads one line. Blank lines and lines without a "<CALL:" tag, in any
+            ' letter case, are skipped.
             tmp = sr.ReadLine()
 
             If (Trim(tmp) = "") Then
@@ -769,7 +767,7 @@ Public Class Form51
             End If
 
 
-            If (InStr(tmp, "<CALL:") <= 0) Then
+            If (InStr(UCase(tmp), "<CALL:") <= 0) Then
                 Continue While
             End If
 
