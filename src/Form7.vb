@@ -53,8 +53,8 @@ Public Class Form7
 
         Dim colCount As Integer
         '列ヘッダーの見た目を変える
-        For i As Long = 0 To DataGridView1.ColumnCount - 1
-            DataGridView1.Columns(colCount).HeaderCell = New Module2.dgvColumnHeaderCell
+        For i As Integer = 0 To DataGridView1.ColumnCount - 1
+            DataGridView1.Columns(i).HeaderCell = New Module2.dgvColumnHeaderCell
         Next
         'センタリングする
         With DataGridView1.ColumnHeadersDefaultCellStyle
@@ -326,6 +326,7 @@ tugi:
             Dim i As Integer
 
             ' The row to delete is the row of the current cell, so it is the row last clicked.
+            If DataGridView1.CurrentCell Is Nothing Then Exit Sub
             i = DataGridView1.CurrentCell.RowIndex
 
             col0 = DataGridView1.Item(0, i).Value.ToString
