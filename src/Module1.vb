@@ -420,8 +420,11 @@ Module Module1
                              saveFileName,
                              0,
                              0)
+        If Ret <> 0 Then
+            Exit Sub
+        End If
         ' Encoding.Default is the system ANSI code page.
-        Dim sr8 As New System.IO.StreamReader(saveFileName, System.Text.Encoding.Default)
+        Using sr8 As New System.IO.StreamReader(saveFileName, System.Text.Encoding.Default)
         fp = 0
         fp6 = 0
 
@@ -456,6 +459,7 @@ Module Module1
         Loop
         '最後にアクセスした月を探す
         sr8.Close()
+        End Using
         '2か月前flag探し
         Dim tmp_LimitDateMonth() = Split(LimitDateMonth, "_")
 
@@ -518,7 +522,7 @@ Module Module1
         End With
     End Sub
     Public Function cntLineFromFile(ByVal filePath As String) As Long
-        Dim sr As New System.IO.StreamReader(filePath)
+        Using sr As New System.IO.StreamReader(filePath)
         Dim lineCnt As Long
         Do While sr.Peek() >= 0
             sr.ReadLine()
@@ -527,6 +531,7 @@ Module Module1
         ' Also stores the count in fp_cnt.
         fp_cnt = CInt(lineCnt)
         Return lineCnt
+        End Using
     End Function
     ''' <summary>
     ''' Sequential layout: lupdt takes bytes 0-3, then four 4-byte integers at 4, 8, 0xC and 0x10,
