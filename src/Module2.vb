@@ -141,7 +141,7 @@ Module Module2
         hhmm_hh = buf3(0)
         hhmm_mm = buf3(1)
 
-        Dim UTCTime As DateTimeOffset = New DateTimeOffset(New DateTime(2000, 9, 24, 15, 30, 0), New TimeSpan(0, 0, 0))
+        Dim UTCTime As DateTimeOffset = New DateTimeOffset(New DateTime(CInt(buf(0)), CInt(buf(1)), CInt(Split(buf(2), " ")(0)), CInt(buf3(0)), CInt(buf3(1)), 0), New TimeSpan(0, 0, 0))
 
         ' ToLocalTime uses the machine's time zone, not a fixed +9 hours.
         Dim locTime As DateTimeOffset = UTCTime.ToLocalTime()
@@ -150,7 +150,7 @@ Module Module2
         ' Pads and trims the time field to hh:mm, so "9:30:00" becomes "09:30:00" and then
         ' "09:30". The date part follows the current culture used by ToString.
         buf2 = Right("0" + buf5(1), 8)
-        buf2 = Right(buf2, 5)
+        buf2 = Left(buf2, 5)
         jst_yymmdd_hhmm = buf5(0) + " " + buf2
     End Sub
 
@@ -168,13 +168,13 @@ Module Module2
 
         ' The +9 hour offset marks the value as JST, so ToUniversalTime subtracts nine hours:
         ' 15:30 +09:00 becomes 06:30.
-        Dim UTCTime As DateTimeOffset = New DateTimeOffset(New DateTime(2000, 9, 24, 15, 30, 0), New TimeSpan(9, 0, 0))
+        Dim UTCTime As DateTimeOffset = New DateTimeOffset(New DateTime(CInt(buf(0)), CInt(buf(1)), CInt(Split(buf(2), " ")(0)), CInt(buf3(0)), CInt(buf3(1)), 0), New TimeSpan(9, 0, 0))
 
         Dim locTime As DateTimeOffset = UTCTime.ToUniversalTime()
 
         Dim buf5() As String = locTime.ToString().Split(New String() {" "}, StringSplitOptions.None)
         buf2 = Right("0" + buf5(1), 8)
-        buf2 = Right(buf2, 5)
+        buf2 = Left(buf2, 5)
         utc_yymmdd_hhmm = buf5(0) + " " + buf2
     End Sub
 
