@@ -159,7 +159,7 @@ Module Module3
                 ' An ESC in either of the last two positions of the array scores nothing.
                 If lIndex <= (UBound(bytCode) - 2) Then
                     '1 ASCII &h1B&h28&h42
-                    If ((bytCode(lIndex + 1) = &H28) And (bytCode(lIndex + 1) <= &H42)) Then
+                    If ((bytCode(lIndex + 1) = &H28) And (bytCode(lIndex + 2) = &H42)) Then
                         iMode = JISMODE.asci
                         iPoint += 3 * Multi_ByteWeight
                         lIndex = lIndex + 2
@@ -168,14 +168,14 @@ Module Module3
                         If fixFlag = True Then Return JUDGEFIX
                     End If
                     '1 ROMAN &h1B&h28&h4A JIS X 0201 1976
-                    If ((bytCode(lIndex + 1) = &H28) And (bytCode(lIndex + 1) <= &H4A)) Then
+                    If ((bytCode(lIndex + 1) = &H28) And (bytCode(lIndex + 2) = &H4A)) Then
                         iMode = JISMODE.roma
                         iPoint += 3 * Multi_ByteWeight
                         lIndex = lIndex + 2
                         If fixFlag = True Then Return JUDGEFIX
                     End If
                     '1 KANA &h1B&h28&h49 JIS X 0201 1976
-                    If ((bytCode(lIndex + 1) = &H28) And (bytCode(lIndex + 1) <= &H49)) Then
+                    If ((bytCode(lIndex + 1) = &H28) And (bytCode(lIndex + 2) = &H49)) Then
                         iMode = JISMODE.kana
                         iPoint += 3 * Multi_ByteWeight
                         lIndex = lIndex + 2
@@ -183,21 +183,21 @@ Module Module3
                     End If
 
                     '2 &h1B&h24&h40 JIS X 0208 1978
-                    If ((bytCode(lIndex + 1) = &H24) And (bytCode(lIndex + 1) <= &H40)) Then
+                    If ((bytCode(lIndex + 1) = &H24) And (bytCode(lIndex + 2) = &H40)) Then
                         iMode = JISMODE.kanO
                         iPoint += 3 * Multi_ByteWeight
                         lIndex = lIndex + 2
                         If fixFlag = True Then Return JUDGEFIX
                     End If
                     '2 &h1B&h24&h42 JIS X 0208 1990
-                    If ((bytCode(lIndex + 1) = &H24) And (bytCode(lIndex + 1) <= &H42)) Then
+                    If ((bytCode(lIndex + 1) = &H24) And (bytCode(lIndex + 2) = &H42)) Then
                         iMode = JISMODE.kanN
                         iPoint += 3 * Multi_ByteWeight
                         lIndex = lIndex + 2
                         If fixFlag = True Then Return JUDGEFIX
                     End If
                     '2 &h1B&h24&h44 JIS X 0208 2000
-                    If ((bytCode(lIndex + 1) = &H24) And (bytCode(lIndex + 1) <= &H44)) Then
+                    If ((bytCode(lIndex + 1) = &H24) And (bytCode(lIndex + 2) = &H44)) Then
                         iMode = JISMODE.kanH
                         iPoint += 3 * Multi_ByteWeight
                         lIndex = lIndex + 2
