@@ -2,6 +2,7 @@ Option Explicit On
 Imports System
 Imports System.IO
 Imports System.Text
+Imports System.Text.RegularExpressions
 
 Module get_Entity
 
@@ -338,8 +339,7 @@ Module get_Entity
 
     ''' <summary>
     ''' Resolves thw_call into Entity, get_code, entity_name, get_qth and Continent. The outputs are
-    ''' assigned only on a match, so check get_code_flag, because otherwise they still hold the
-    ''' previous call's values.
+    ''' cleared first and assigned only on a match, so they stay empty when nothing is found.
     ''' </summary>
     Public Sub get_code_entity_sub()
         Try
@@ -348,6 +348,12 @@ Module get_Entity
             iFind = 0
 
             get_code_flag = 0
+            Entity = ""
+            entity_ = ""
+            get_code = ""
+            entity_name = ""
+            get_qth = ""
+            Continent = ""
             ary_entity_Unique_callsign_find_flag = 0
             ' Exact callsigns are tried before any prefix. List.IndexOf compares strings
             ' ordinally, so case must match cty.dat.
@@ -366,15 +372,15 @@ Module get_Entity
 
         If iFind = 0 Then
             Try
-                ' "/MM" and "/AM" must be removed before "/M", or a stray "M" would be left.
+                ' Each suffix is removed only as a whole slash part, so "/PJ2" or "/6Y" stays.
                 ' Replace is case-sensitive, so lowercase suffixes stay.
-                buf = Replace(buf, "/P", "")
-                buf = Replace(buf, "/QRP", "")
-                buf = Replace(buf, "/MM", "")
-                buf = Replace(buf, "/AM", "")
-                buf = Replace(buf, "/M", "")
+                buf = Regex.Replace(buf, "/P(?=/|$)", "")
+                buf = Regex.Replace(buf, "/QRP(?=/|$)", "")
+                buf = Regex.Replace(buf, "/MM(?=/|$)", "")
+                buf = Regex.Replace(buf, "/AM(?=/|$)", "")
+                buf = Regex.Replace(buf, "/M(?=/|$)", "")
                 For i As Integer = 0 To 9
-                    buf = Replace(buf, "/" & i.ToString(), "")
+                    buf = Regex.Replace(buf, "/" & i.ToString() & "(?=/|$)", "")
                 Next
 
                 If InStr(buf, "/") > 0 Then
@@ -492,10 +498,10 @@ Module get_Entity
                     get_qth = ary_entity_name_mas(index2)
                 Else
                     If ary_entity_Unique_callsign_find_flag = 1 Then
-                        entity_ = ary_entity_mas(index3)
-                        get_code = ary_thw_code_mas(index3)
-                        entity_name = ary_entity_name_mas(index3)
-                        get_qth = ary_entity_name_mas(index3)
+                        entity_ = Entity
+                        get_code = ""
+                        entity_name = ""
+                        get_qth = ""
                     End If
                 End If
             End If
