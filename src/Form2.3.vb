@@ -426,10 +426,9 @@ Partial Public Class Form2
                 MessageBox.Show("メニューの [ QSL Mark ] より" & vbCrLf & " [ Hamlog.hdb より取得 ]　及び" & vbCrLf & "[ ＱＳＬ受領マークの編集 ] をしてください。")
             End If
             sw.Stop()
-            ' Elapsed.Minutes is only the minutes component, so hours are not shown. Milliseconds
-            ' can take three digits, e.g. 2 min 5.042 s shows "02:05:42" and 2 min 5.420 s shows
-            ' "02:05:420".
-            lbuf = sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & ":" & sw.Elapsed.Milliseconds.ToString("00")
+            ' Whole hours, minutes, seconds and three-digit milliseconds, e.g. 2 min 5.042 s shows
+            ' "00:02:05.042".
+            lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
             Label1.Text = hdb_ary_rec.ToString() & " 件"
             Label5.Text = "Hamlog.hdb 読込終了"
             Label5.ForeColor = Color.Blue

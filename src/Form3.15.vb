@@ -215,9 +215,9 @@ Partial Public Class Form3
 
         sw.Stop()
 
-        ' Only the minutes within the hour are shown, and milliseconds can take three digits. A
-        ' run of 65 min 3 s 7 ms reads "05:03:07", and one of 250 ms shows "250".
-        lbuf = sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & ":" & sw.Elapsed.Milliseconds.ToString("00")
+        ' Whole hours, minutes, seconds and three-digit milliseconds. A run of 65 min 3 s 7 ms reads
+        ' "01:05:03.007".
+        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
 
         Label2.Text = "所要時間 : " & lbuf
         Label2.Refresh()

@@ -564,9 +564,9 @@ DataGridView2_CellContentClick_NG:
 
 
         sw.Stop()
-        ' Only the minutes component is shown, so a run of an hour or more wraps. Milliseconds can
-        ' take three digits; for example, 75.4 s gives "01:15:400".
-        lbuf = sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & ":" & sw.Elapsed.Milliseconds.ToString("00")
+        ' Whole hours, minutes, seconds and three-digit milliseconds; for example, 75.4 s gives
+        ' "00:01:15.400".
+        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
 
 
         Me.Enabled = True

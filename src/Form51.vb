@@ -58,9 +58,8 @@ Public Class Form51
 
         Call read_hdb()
         sw.Stop()
-        ' Minutes and seconds wrap, so hours are dropped. Milliseconds can print as three digits,
-        ' for example "345".
-        lbuf = sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + ":" + sw.Elapsed.Milliseconds.ToString("00")
+        ' Whole hours, minutes, seconds and three-digit milliseconds, for example "00:00:01.345".
+        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
 
         Label1.Text = "Hamlog.hdb 読込終了"
         Label1.ForeColor = Color.Blue
@@ -338,7 +337,7 @@ Public Class Form51
         DataGridView1.Visible = True
 
         sw.Stop()
-        lbuf = sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + ":" + sw.Elapsed.Milliseconds.ToString("00")
+        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
 
         Label1.Text = "Hamlog.csv 表示"
         Label1.ForeColor = Color.Blue
@@ -443,7 +442,7 @@ Public Class Form51
 
         FileClose(fileNo2)
         sw.Stop()
-        lbuf = sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + ":" + sw.Elapsed.Milliseconds.ToString("00")
+        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
 
         Label1.Text = "Hamlog.csv 表示"
         Label1.ForeColor = Color.Blue
@@ -618,7 +617,7 @@ Public Class Form51
         ProgressBar1.Value = 1
 
         sw.Stop()
-        lbuf = sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + ":" + sw.Elapsed.Milliseconds.ToString("00")
+        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
 
         Label1.Text = "Hamlog.csv 表示"
         Label1.ForeColor = Color.Blue
@@ -816,7 +815,7 @@ Public Class Form51
 
 
         sw.Stop()
-        lbuf = sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + ":" + sw.Elapsed.Milliseconds.ToString("00")
+        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
 
         Label1.Text = "adif_key_DateTime_ary 作成済"
         Label1.ForeColor = Color.Blue
