@@ -143,8 +143,8 @@ Module Module2
 
         Dim UTCTime As DateTimeOffset = New DateTimeOffset(New DateTime(CInt(buf(0)), CInt(buf(1)), CInt(Split(buf(2), " ")(0)), CInt(buf3(0)), CInt(buf3(1)), 0), New TimeSpan(0, 0, 0))
 
-        ' ToLocalTime uses the machine's time zone, not a fixed +9 hours.
-        Dim locTime As DateTimeOffset = UTCTime.ToLocalTime()
+        ' JST is a fixed nine hours ahead of UTC, whatever zone the machine is set to.
+        Dim locTime As DateTimeOffset = UTCTime.ToOffset(New TimeSpan(9, 0, 0))
 
         Dim buf5() As String = locTime.ToString().Split(New String() {" "}, StringSplitOptions.None)
         ' Pads and trims the time field to hh:mm, so "9:30:00" becomes "09:30:00" and then
