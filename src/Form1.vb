@@ -1545,9 +1545,9 @@ Public Class Form1
     End Sub
 
     Private Sub JPGBUNRUIToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles JPGBUNRUIToolStripMenuItem.Click
-        Dim Conf29_Form9 As New Form19
-        Conf29_Form9.ShowDialog(Me)
-        Conf29_Form9.Dispose()
+        Dim Conf19_Form As New Form19
+        Conf19_Form.ShowDialog(Me)
+        Conf19_Form.Dispose()
         If InStr(tmp, "<A HREF=Javascript:popupGraphic(") > 0 Then
             Dim sAry1() As String = New String() {"&VisitorCallsign=EVVOTEC&"}
             Dim sAry2() As String = tmp.Split(sAry1, StringSplitOptions.None)    'tmp を "&VisitorCallsign=" で分割し以降を削除

@@ -122,38 +122,38 @@ Partial Public Class Form2
         ' The flag is set and saved to the ini before the editor opens.
         edit_QSL_mark2 = "1"
         ini_write()
-        Dim Namechangeform As New Form60
-        Namechangeform.ShowDialog(Me)
+        Dim frm60 As New Form60
+        frm60.ShowDialog(Me)
         ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
-        Namechangeform.Dispose()
+        frm60.Dispose()
     End Sub
 
     Private Sub MatchOKhdbcsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchOKhdbcsvToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub MatchOKhdbcsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchOKhdbcsvToolStripMenuItem.Click")
         ' call_form_flag is set before the form opens. Each click opens a new instance.
         call_form_flag = 2
-        Dim Namechangeform As New Form11
-        Namechangeform.ShowDialog(Me)
+        Dim frm11 As New Form11
+        frm11.ShowDialog(Me)
     End Sub
 
     Private Sub MatchNGArchivecsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchNGArchivecsvToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub MatchNGArchivecsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchNGArchivecsvToolStripMenuItem.Click")
         call_form_flag = 2
-        Dim Namechangeform As New Form12
-        Namechangeform.ShowDialog(Me)
+        Dim frm12 As New Form12
+        frm12.ShowDialog(Me)
     End Sub
 
     Private Sub NeedupdatehdbcsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NeedupdatehdbcsvToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub NeedupdatehdbcsvToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NeedupdatehdbcsvToolStripMenuItem.Click")
         call_form_flag = 2
-        Dim Namechangeform As New Form14
-        Namechangeform.ShowDialog(Me)
+        Dim frm14 As New Form14
+        frm14.ShowDialog(Me)
     End Sub
 
     Private Sub MatchresultToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MatchresultToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub MatchresultToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles NeedupdatehdbcsvToolStripMenuItem.Click")
-        Dim Namechangeform As New Form20
-        Namechangeform.ShowDialog(Me)
+        Dim frm20 As New Form20
+        frm20.ShowDialog(Me)
     End Sub
 
     Private Sub CheckBox2_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox2.CheckedChanged
@@ -174,8 +174,8 @@ Partial Public Class Form2
     Private Sub EditToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles EditToolStripMenuItem.Click
         PrintLine(fileNo30, "    Private Sub EditToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles EditToolStripMenuItem.Click")
         call_form_flag = 2
-        Dim Namechangeform As New Form13
-        Namechangeform.ShowDialog(Me)
+        Dim frm13 As New Form13
+        frm13.ShowDialog(Me)
     End Sub
 
     Private Sub load_posi_Form()
@@ -425,7 +425,7 @@ Partial Public Class Form2
 
                                 For j As Long = 0 To memo_last
                                     ' Records are matched by the exact padded text of field 1. Any
-                                    ' change to the padding widths at steps 311 to 322 stops old
+                                    ' change to the padding widths of the key above stops old
                                     ' memo lines from matching. The first memo row with the same
                                     ' key wins.
                                     If buf1 = Match_NG_Archive_csv2_Check_Memo_ary(j, 0) Then

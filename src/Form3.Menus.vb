@@ -165,10 +165,10 @@ Partial Public Class Form3
         Label4.Text = ""
         Label5.Text = ""
 
-        Dim frm2 As New Form10
+        Dim frm10 As New Form10
         ' A form shown with ShowDialog is not disposed when it closes, so it is disposed here.
-        frm2.ShowDialog(Me)
-        frm2.Dispose()
+        frm10.ShowDialog(Me)
+        frm10.Dispose()
     End Sub
 
     Private Sub ALLHDBToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ALLHDBToolStripMenuItem.Click
