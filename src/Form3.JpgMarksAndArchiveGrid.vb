@@ -42,7 +42,7 @@ Partial Public Class Form3
 					Dim stArray3() As String = New String(0) {}        	' 項目数カウント
 					str = tmp
 					stArray3(0) = ","
-					stArray3 = CType(str.Split(stArray3, StringSplitOptions.None), String())
+					stArray3 = str.Split(stArray3, StringSplitOptions.None)
 					fp3 = stArray3.GetUpperBound(0)
 					' An upper bound above 11 means at least 13 fields (0 to 12). Shorter lines
 					' are logged and left out of the array. Because the file is rewritten below,
@@ -89,7 +89,7 @@ Partial Public Class Form3
 					Dim stArray7() As String = New String(0) {}
 					stArray7(0) = " "
 					uruu = tmp4
-					stArray7 = CType(uruu.Split(stArray7, StringSplitOptions.None), String())
+					stArray7 = uruu.Split(stArray7, StringSplitOptions.None)
 					tmp4 = stArray7(0)
 				End If
 				' The file name is built from the call, date, time, band and mode. Slashes in the
@@ -531,7 +531,7 @@ Partial Public Class Form3
 						Dim str As String = tmp
 						tmp1(0) = ","
 						Dim buf As String = str
-						tmp1 = CType(buf.Split(tmp1, System.StringSplitOptions.None), String())	' 区切った要素数個の項目が割り当てられるので項目数を返す
+						tmp1 = buf.Split(tmp1, System.StringSplitOptions.None)	' 区切った要素数個の項目が割り当てられるので項目数を返す
 						' There is no field count check here. Every line must have at least 13
 						' fields, or the index error ends the application through the handler
 						' below.

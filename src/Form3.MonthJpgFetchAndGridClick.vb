@@ -440,7 +440,7 @@ Button17_sub_3_1_go_next:
         If System.IO.File.Exists(disp_jpg_name1) Or System.IO.File.Exists(disp_jpg_name2) Then
 
             Dim fm8 = New Form8()
-            fm8.ShowDialog(CType(Me, System.Windows.Forms.IWin32Window))
+            fm8.ShowDialog(Me)
             fm8.Dispose()
 
         Else
@@ -458,7 +458,7 @@ Button17_sub_3_1_go_next:
             DataGridView2_fp_str = buf0
 
             Dim f4 = New Form4()
-            f4.ShowDialog(CType(Me, System.Windows.Forms.IWin32Window))
+            f4.ShowDialog(Me)
             f4.Dispose()
 
 
