@@ -532,7 +532,7 @@ Partial Public Class Form3
                     Else
                         PrintLine(fileNo30, "      項目数不足： " & tmp)
                         PrintLine(fileNo30, "          " & fp3.ToString & " / 12")
-                        fp6 = fp6
+                        fp6 = fp6 + 1
                     End If
                 Loop
                 sr.Close()
