@@ -568,16 +568,14 @@ Partial Public Class Form3
                 ' The grid row starts from the mark the file will hold: " " until its card is found.
                 DataGridView2.Item(11, CInt(Val(tmp0))).Value = Archive_all_csv_ary(row, 11)
                 For jpg_no = 0 To fp - 1
-                    ' Val of column 0 after Trim, so " 42" gives 42. Text that does not parse
-                    ' gives 0, and the index -1 then throws into the Catch below.
+                    ' Val of column 0 after Trim, so " 42" gives 42.
                     fp1 = CInt(Val(tmp0))
                     buf = Replace(FolderName_ary(jpg_no), strPath_htm_jpg & login_ID_ & "\jpg\", "")
 
                     If tmp = buf Then
-                        ' This relies on the archive row with sequence n sitting at array row n -
-                        ' 1 and grid row n, below the header-text row 0. Sequences start at 1 and
-                        ' rise by one when make_all_Archive_csv_sub_2 writes the file.
-                        Archive_all_csv_ary(fp1 - 1, 11) = "*"
+                        ' The file's mark goes on the record whose name matched. The grid shows
+                        ' sequence n at row n, below the header-text row 0.
+                        Archive_all_csv_ary(row, 11) = "*"
 
                         ' The grid must already hold a row for every sequence. A missing row
                         ' throws and ends in the Catch.
