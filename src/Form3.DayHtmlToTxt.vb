@@ -62,14 +62,10 @@ Partial Public Class Form3
 
             fileName12 = strPath_htm_jpg + login_ID_ + "\htm\" + set_yyyy + "_" + set_mm + "_" + set_dd + ".htm_0"
             PrintLine(fileNo30, "           System.IO.StreamWriter(fileName12) : " + fileName12)
-            Try
-                Using sw = New System.IO.StreamWriter( _
-                fileName12, False, System.Text.Encoding.Default)
-                    sw.Write(TextBox1.Text)
-                End Using
-            Catch ex As Exception
-                Throw
-            End Try
+            Using sw = New System.IO.StreamWriter( _
+            fileName12, False, System.Text.Encoding.Default)
+                sw.Write(TextBox1.Text)
+            End Using
 
             Dim sp As Integer
             sp = 0

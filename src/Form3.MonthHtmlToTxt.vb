@@ -57,13 +57,9 @@ Partial Public Class Form3
             TextBox1.Text = Replace(TextBox1.Text, "<IMG SRC=", vbCrLf & "<IMG SRC=")
             fileName12 = strPath_htm_jpg & login_ID_ & "\htm\" & set_yyyy & "_" & set_mm & ".htm_0"
             PrintLine(fileNo30, "           System.IO.StreamWriter(fileName12) : " & fileName12)
-            Try
-                Using sw0 As New System.IO.StreamWriter(fileName12, False, System.Text.Encoding.Default)
-                    sw0.Write(TextBox1.Text)
-                End Using
-            Catch ex As Exception
-                Throw
-            End Try
+            Using sw0 As New System.IO.StreamWriter(fileName12, False, System.Text.Encoding.Default)
+                sw0.Write(TextBox1.Text)
+            End Using
 
             tmp_NO = 0
             fileName12 = strPath_htm_jpg & login_ID_ & "\htm\" & set_yyyy & "_" & set_mm & ".htm_0"
