@@ -107,6 +107,7 @@ Partial Public Class Form3
         ' 解析
         fileName8 = strPath_set & login_ID_ & "\Archive\" & login_ID_ & "_Archive.csv"
         fileName4 = strPath_set & login_ID_ & "\Archive\Archive_Selector.csv"
+        ' A missing selector file is logged and thrown before the archive file is opened.
         If System.IO.File.Exists(fileName4) = False Then
             PrintLine(fileNo30, "              fileName4 : " & fileName4 & "　無し")
             If new_add_Archive_Selector_csv_flag = 1 Then
@@ -117,8 +118,6 @@ Partial Public Class Form3
         ' False overwrites the whole archive file on every run. Encoding.Default is the system
         ' ANSI code page.
         Using sw1 As New System.IO.StreamWriter(fileName8, False, System.Text.Encoding.Default)
-
-            fileName4 = strPath_set & login_ID_ & "\Archive\Archive_Selector.csv"
 
             fileName2 = strPath_htm_jpg & login_ID_ & "\jpg\Archive_all_jpg_url.txt"
             fileName16 = strPath_htm_jpg & login_ID_ & "\jpg\Archive_tuika_jpg_url.txt"
@@ -134,11 +133,6 @@ Partial Public Class Form3
 
                     fileName10 = strPath_htm_jpg & login_ID_ & "\Archive\PaideQSLPagecfm\Archive_all_jpg_url.txt"
                     Using sw4 As New System.IO.StreamWriter(fileName10, False, System.Text.Encoding.Default)
-                        If System.IO.File.Exists(fileName4) = False Then
-                            PrintLine(fileNo30, "              fileName4 : " & fileName4 & "　無し")
-                        End If
-                        ' A missing selector file is logged and thrown before the archive
-                        ' file is opened.
                         Using sr1 As New System.IO.StreamReader(fileName4, System.Text.Encoding.Default)
                             ffp2 = 1
                             Do Until sr1.Peek() = -1

@@ -437,7 +437,7 @@ Button17_sub_3_1_go_next:
         End If
 
 
-        If System.IO.File.Exists(disp_jpg_name1) Or System.IO.File.Exists(disp_jpg_name2) Then
+        If disp_jpg_name <> "" Then
 
             Dim fm8 = New Form8()
             fm8.ShowDialog(Me)
