@@ -145,9 +145,7 @@ Partial Public Class Form2
         ' Timing stops before the result dialogs, so user wait time is not counted.
         sw.Stop()
         '結果表示
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & _
-        sw.Elapsed.Seconds.ToString("00") & "." & _
-        sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label1.Text = login_ID_ & "_Archive.csv : " & CStr(Archive_csv2_rec)
         Label1.Refresh()
 

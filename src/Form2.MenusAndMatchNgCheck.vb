@@ -462,7 +462,7 @@ Partial Public Class Form2
             sw.Stop()
             ' The format is hours:minutes:seconds.milliseconds. For example, 1 min 5.250 s shows as
             ' "00:01:05.250".
-            lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+            lbuf = sw_elapsed_str()
             EditToolStripMenuItem.Enabled = True
             Label1.Text = login_ID_ & "_Archive.csv : " & CStr(Archive_csv2_rec)
             Label1.Refresh()

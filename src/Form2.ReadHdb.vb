@@ -428,7 +428,7 @@ Partial Public Class Form2
             sw.Stop()
             ' Whole hours, minutes, seconds and three-digit milliseconds, e.g. 2 min 5.042 s shows
             ' "00:02:05.042".
-            lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+            lbuf = sw_elapsed_str()
             Label1.Text = hdb_ary_rec.ToString() & " 件"
             Label5.Text = "Hamlog.hdb 読込終了"
             Label5.ForeColor = Color.Blue

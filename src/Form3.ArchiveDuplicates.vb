@@ -217,7 +217,7 @@ Partial Public Class Form3
 
         ' Whole hours, minutes, seconds and three-digit milliseconds. A run of 65 min 3 s 7 ms reads
         ' "01:05:03.007".
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
 
         Label2.Text = "所要時間 : " & lbuf
         Label2.Refresh()

@@ -510,7 +510,7 @@ Partial Public Class Form3
         Label4.ForeColor = Color.Green
         Label4.Refresh()
 
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
 
         Label5.Text = "所要時間 : " & lbuf
         Label5.Refresh()

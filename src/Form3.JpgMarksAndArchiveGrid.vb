@@ -260,7 +260,7 @@ Partial Public Class Form3
 					If System.IO.File.Exists(fileName4) = False Then
 						PrintLine(fileNo30, "              fileName4 : " & fileName4 & "　無し")
 					End If
-					Dim sel_rec As Integer = System.IO.File.ReadAllLines(fileName4).Length
+					Dim sel_rec As Long = cntLineFromFile(fileName4)
 					Using sr3 As New System.IO.StreamReader(fileName4, System.Text.Encoding.Default)
 						ffp2 = 1
 						Do While sr3.Peek() >= 0

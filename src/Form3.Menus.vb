@@ -70,7 +70,7 @@ Partial Public Class Form3
         sw.Stop()
         ' Whole hours, minutes, seconds and three-digit milliseconds. For example, 1 h 2 min 3 s
         ' 250 ms shows as "01:02:03.250".
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label4.Text = "処 理 完 了"
         Application.DoEvents()
 
@@ -343,7 +343,7 @@ Partial Public Class Form3
         disp_mycall_Archive_csv_sub()
 
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label7.Text = lbuf
         Label5.Text = "保 存 終 了"
 

@@ -566,7 +566,7 @@ DataGridView2_CellContentClick_NG:
         sw.Stop()
         ' Whole hours, minutes, seconds and three-digit milliseconds; for example, 75.4 s gives
         ' "00:01:15.400".
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
 
 
         Me.Enabled = True

@@ -55,7 +55,7 @@ Public Class Form45
         sw.Stop()
         ' Whole hours, minutes, seconds and three-digit milliseconds. For example, 65.042 s shows as
         ' "00:01:05.042".
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label3.Text = "所要時間 : " & lbuf
         Label3.ForeColor = System.Drawing.Color.Green
         Label3.Refresh()

@@ -126,7 +126,7 @@ Public Class Form50
                 Label3.Text = fp.ToString
             End If
             sw.Stop()
-            lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+            lbuf = sw_elapsed_str()
             Label2.Text = "所要時間 : " & lbuf
             Label2.Refresh()
             Label1.Text = "完了"
@@ -229,7 +229,7 @@ Public Class Form50
         FileClose(fileNo2)
         FileClose(fileNo3)
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label2.Text = "所要時間 : " & lbuf
         Label2.Refresh()
         Label1.Text = "完了"
@@ -286,7 +286,7 @@ Public Class Form50
         FileClose(fileNo2)
         End Try
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label2.Text = "所要時間 : " & lbuf
         Label2.Refresh()
         Label1.Text = "完了"
@@ -321,7 +321,7 @@ Public Class Form50
         st.Close()
         FileClose(fileNo2)
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label2.Text = "所要時間 : " & lbuf
         Label2.Refresh()
         Label1.Text = "完了"
@@ -475,7 +475,7 @@ Public Class Form50
         st.Close()
         FileClose(fileNo2)
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label2.Text = "所要時間 : " & lbuf
         Label2.Refresh()
         Label1.Text = "完了"
@@ -709,7 +709,7 @@ Public Class Form50
         FileClose(fileNo2)
         End Try
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
         Label2.Text = "所要時間 : " & lbuf
         Label2.Refresh()
         Label1.Text = "完了"

@@ -59,7 +59,7 @@ Public Class Form51
         Call read_hdb()
         sw.Stop()
         ' Whole hours, minutes, seconds and three-digit milliseconds, for example "00:00:01.345".
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
 
         Label1.Text = "Hamlog.hdb 読込終了"
         Label1.ForeColor = Color.Blue
@@ -337,7 +337,7 @@ Public Class Form51
         DataGridView1.Visible = True
 
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
 
         Label1.Text = "Hamlog.csv 表示"
         Label1.ForeColor = Color.Blue
@@ -442,7 +442,7 @@ Public Class Form51
 
         FileClose(fileNo2)
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
 
         Label1.Text = "Hamlog.csv 表示"
         Label1.ForeColor = Color.Blue
@@ -617,7 +617,7 @@ Public Class Form51
         ProgressBar1.Value = 1
 
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
 
         Label1.Text = "Hamlog.csv 表示"
         Label1.ForeColor = Color.Blue
@@ -815,7 +815,7 @@ Public Class Form51
 
 
         sw.Stop()
-        lbuf = Math.Floor(sw.Elapsed.TotalHours).ToString("00") + ":" + sw.Elapsed.Minutes.ToString("00") + ":" + sw.Elapsed.Seconds.ToString("00") + "." + sw.Elapsed.Milliseconds.ToString("000")
+        lbuf = sw_elapsed_str()
 
         Label1.Text = "adif_key_DateTime_ary 作成済"
         Label1.ForeColor = Color.Blue

@@ -534,6 +534,13 @@ Module Module1
         End Using
     End Function
     ''' <summary>
+    ''' The shared stopwatch sw's time as whole hours, minutes, seconds and three-digit
+    ''' milliseconds, e.g. "00:01:05.042".
+    ''' </summary>
+    Public Function sw_elapsed_str() As String
+        Return Math.Floor(sw.Elapsed.TotalHours).ToString("00") & ":" & sw.Elapsed.Minutes.ToString("00") & ":" & sw.Elapsed.Seconds.ToString("00") & "." & sw.Elapsed.Milliseconds.ToString("000")
+    End Function
+    ''' <summary>
     ''' Sequential layout: lupdt takes bytes 0-3, then four 4-byte integers at 4, 8, 0xC and 0x10,
     ''' and Temp takes 260 bytes from 0x14, for 280 bytes in all. Field order and sizes must match
     ''' the DLL.
