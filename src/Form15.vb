@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 
 ''' <summary>
 ''' Drives the eQSL pages in WebBrowser1 step by step. It splits an ADIF file into records with and
@@ -389,13 +389,13 @@ Public Class Form15
             PrintLine(fileNo30, "              fileName1 : " & fileName1 & "　無し")
         End If
         Dim sr As New System.IO.StreamReader(fileName1, System.Text.Encoding.Default)
-        ' Copies lines to the header file until one contains upper-case "<EOH>", reading at most
-        ' 11. If the file ends first, ReadLine returns Nothing, and ToUpper throws.
+        ' Copies lines to the header file until one contains "<EOH>" in any case, reading at
+        ' most 11. If the file ends first, ReadLine returns Nothing, and ToUpper throws.
         For i = 0 To 10
             tmp = sr.ReadLine()
             PrintLine(fileNo3, tmp)
             tmp1 = tmp.ToUpper
-            If InStr(tmp, "<EOH>") > 0 Then
+            If InStr(tmp1, "<EOH>") > 0 Then
                 Exit For
             End If
         Next
@@ -710,11 +710,11 @@ Public Class Form15
                             data115 = tmp2.Split(data15, StringSplitOptions.None)
                             buf = Trim(data115(0))
                             ' mode_ary is in the order of the form's Mode options, so its index is
-                            ' the selectedIndex to set. A mode not in the list gives -1, and
-                            ' mode_ary(-1) throws.
+                            ' the selectedIndex to set. A mode not in the list gives -1 and keeps
+                            ' its own text, so the form cannot match it and the check fails.
                             index1 = mode_ary.IndexOf(buf)
                             QSO_Mode = index1.ToString
-                            QSO_Mode_ = mode_ary(index1)
+                            QSO_Mode_ = If(index1 < 0, buf, mode_ary(index1))
 
                         End If
                         If InStr(tmp1, "<SUBMODE:") > 0 Then
@@ -726,7 +726,7 @@ Public Class Form15
                             buf = Trim(data115(0))
                             index1 = mode_ary.IndexOf(buf)
                             QSO_Mode = index1.ToString
-                            QSO_Mode_ = mode_ary(index1)
+                            QSO_Mode_ = If(index1 < 0, buf, mode_ary(index1))
                             sub_mode_str = buf
                             submode_flag = 1 'ON
                         End If
@@ -914,8 +914,8 @@ Public Class Form15
 
                 Case 7
                     ' Button12_sub_2 writes into this page's elements, so entry is enabled only
-                    ' once the page has loaded.
-                    Button12.Enabled = True
+                    ' once the page has loaded, and only while a record is left to type.
+                    Button12.Enabled = (QSO_data_ary_fp < QSO_data_ary_rec)
 
                 Case 99
                     'Logout
@@ -1336,7 +1336,7 @@ Public Class Form15
             ' Band and mode come back as list text through the same tables used to pick the index.
             get_QSO_Band_ = band_ary(fp)
             fp = .Document.GetElementsByTagName("SELECT")(4).GetAttribute("selectedIndex")
-            get_QSO_Mode_ = mode_ary(fp)
+            get_QSO_Mode_ = If(fp < 0, "", mode_ary(fp))
             get_RSTSent_ = .Document.GetElementById("RSTSent").GetAttribute("Value")
             get_QSO_Comment_ = .Document.GetElementById("Comment").GetAttribute("Value")
 

@@ -70,21 +70,35 @@ Public Class UploadTest
     Public Sub LogEntrySubmitsEachJapaneseRecord()
         Dim sent As String = Nothing
         Dim checks As New List(Of String)
-        WithForm15(Header &
+        Dim enabledAfterAll As Boolean = True
+        ' A lower-case end of header; a mode the Log Entry page does not offer.
+        WithForm15("ADIF export <eoh>" & vbCrLf &
             "<CALL:6>JA2XYZ <QSO_DATE:8>20230902 <TIME_ON:4>1115 <BAND:4>70CM <MODE:2>FM <RST_SENT:2>59 <QSLMSG:10>ありがとう <EOR>" & vbCrLf &
+            "<CALL:6>JA4BBB <QSO_DATE:8>20231001 <TIME_ON:4>0800 <BAND:3>2M <MODE:4>C4FM <RST_SENT:2>59 <QSLMSG:10>ありがとう <EOR>" & vbCrLf &
             "<CALL:6>JA3AAA <QSO_DATE:8>20231015 <TIME_ON:4>0945 <BAND:3>20M <MODE:4>MFSK <SUBMODE:3>FT4 <RST_SENT:3>-12 <QSLMSG:5>また! <EOR>" & vbCrLf,
             Sub(f15)
+                ' ５－１．Log Entry: the page loads at once and DocumentCompleted follows in the queue.
+                Dim openLogEntry = Sub()
+                                       f15.Button7.PerformClick()
+                                       Dim loaded As Boolean = False
+                                       f15.BeginInvoke(New Action(Sub() loaded = True))
+                                       WaitFor(Function() loaded)
+                                   End Sub
                 f15.CheckBox1.Checked = True
-                For n As Integer = 1 To 2
-                    f15.Button7.PerformClick()
-                    WaitFor(Function() f15.Button12.Enabled AndAlso f15.WebBrowser1.DocumentText.Contains("VisitorCallsign"))
+                For n As Integer = 1 To 3
+                    openLogEntry()
                     f15.Button12.PerformClick()
-                    WaitFor(Function() f15.WebBrowser1.DocumentText.Contains("entered"))
+                    WaitFor(Function() f15.Label16.Text.Contains("Ｎ Ｇ") OrElse f15.WebBrowser1.DocumentText.Contains("entered"))
                     checks.Add(f15.Label16.Text)
                 Next
+                ' Log Entry opened again once every record is typed leaves 次のデータを転送 off.
+                openLogEntry()
+                enabledAfterAll = f15.Button12.Enabled
             End Sub, sent)
-        Assert.Equal({"確 認 Ｏ Ｋ", "確 認 Ｏ Ｋ"}, checks)
+        Assert.Equal({"確 認 Ｏ Ｋ", "確 認 Ｎ Ｇ", "確 認 Ｏ Ｋ"}, checks)
+        Assert.False(enabledAfterAll)
         Assert.Contains("<CALL:6>JA2XYZ <QSO_DATE:8>20230902 <TIME_ON:4>1115 <BAND:4>70CM <MODE:2>FM <RST_SENT:2>59", sent)
+        Assert.DoesNotContain("JA4BBB", sent)
         Assert.Contains("<CALL:6>JA3AAA <QSO_DATE:8>20231015 <TIME_ON:4>0945 <BAND:3>20M <MODE:3>FT4 <RST_SENT:3>-12", sent)
     End Sub
 End Class
