@@ -269,7 +269,8 @@ Public Class Form17
 
         ' Two candidate paths are built, one with the call padded to six characters and one
         ' trimmed. The trimmed name wins when both files exist. When neither exists,
-        ' disp_jpg_name_new keeps its earlier value.
+        ' disp_jpg_name_new is empty and no card is shown.
+        disp_jpg_name_new = ""
         disp_jpg_name1 = strPath_htm_jpg & login_ID_ & "\jpg\" & buf1 & "_" & buf2 & "_" & buf3 & "_" & buf4 & "_" & buf5 & ".jpg"
         buf1 = Trim(buf1)
         disp_jpg_name2 = strPath_htm_jpg & login_ID_ & "\jpg\" & buf1 & "_" & buf2 & "_" & buf3 & "_" & buf4 & "_" & buf5 & ".jpg"
@@ -289,12 +290,13 @@ Public Class Form17
 
         If File.Exists(disp_jpg_name_new) Then
 
-            With PictureBox1
-                ' A copy of the loaded jpg: Mono does not draw the jpg's own 24-bit image in an AutoSize
-                ' box once the form is shown.
-                .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = New Bitmap(Image.FromFile(disp_jpg_name_new.Replace("\", "/")))
-            End With
+            ' A copy of the loaded jpg: Mono does not draw the jpg's own 24-bit image in an AutoSize
+            ' box once the form is shown. The loaded jpg and the image shown before are released.
+            Using img As Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
+                sChangeImage(PictureBox1, New Bitmap(img))
+            End Using
+        Else
+            sChangeImage(PictureBox1)
         End If
 
 
@@ -420,6 +422,7 @@ Public Class Form17
                 End If
 
                 tmp1 = Replace(tmp1, "/", "-")
+                tmp2 = Replace(tmp2, "-", "_")
                 tmp3 = Replace(tmp3, ":", "")
 
 
@@ -428,8 +431,8 @@ Public Class Form17
                     buf1 = Replace(tmp1, tmp1, pad_call)
                 End If
 
-                ' Builds call_date_time_band_mode.jpg from the raw fields. A call "JA1ABC/1"
-                ' becomes "JA1ABC-1" and a time "12:34" becomes "1234".
+                ' Builds call_date_time_band_mode.jpg as the cards are saved. A call "JA1ABC/1"
+                ' becomes "JA1ABC-1", a date "2023-03-15" "2023_03_15" and a time "12:34" "1234".
                 tmp = tmp1 & "_" & tmp2 & "_" & tmp3 & "_" & tmp4 & "_" & tmp5 & ".jpg"
                 tmp0 = Trim(tmp0)
                 got_jpg_ary(fp5, 0) = tmp0
@@ -505,9 +508,6 @@ Public Class Form17
 
             buf0 = got_jpg_ary(cnt, 0)
             buf1 = got_jpg_ary(cnt, 1)
-            ' Every hyphen in the stored name becomes an underscore before the path is built. A
-            ' call kept as "A-B" is therefore looked up as "A_B".
-            buf1 = Replace(buf1, "-", "_")
             buf2 = got_jpg_ary(cnt, 2)
 
             Call Disp_jpg_sub_2()
@@ -516,7 +516,6 @@ Public Class Form17
 
             buf0 = got_jpg_ary_ja(cnt, 0)
             buf1 = got_jpg_ary_ja(cnt, 1)
-            buf1 = Replace(buf1, "-", "_")
             buf2 = got_jpg_ary_ja(cnt, 2)
 
             Call Disp_jpg_sub_2()
@@ -525,7 +524,6 @@ Public Class Form17
 
             buf0 = got_jpg_ary_dx(cnt, 0)
             buf1 = got_jpg_ary_dx(cnt, 1)
-            buf1 = Replace(buf1, "-", "_")
             buf2 = got_jpg_ary_dx(cnt, 2)
 
             Call Disp_jpg_sub_2()
@@ -560,10 +558,9 @@ Public Class Form17
 
         If File.Exists(disp_jpg_name_new) Then
 
-            With PictureBox1
-                .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = New Bitmap(Image.FromFile(disp_jpg_name_new.Replace("\", "/")))
-            End With
+            Using img As Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
+                sChangeImage(PictureBox1, New Bitmap(img))
+            End Using
 
 
         End If

@@ -325,6 +325,7 @@ Public Class Form9
         End If
 
         'csvに記録された名称.jpg
+        disp_jpg_name_new = ""
         disp_jpg_name1 = strPath_htm_jpg & login_ID_ & "\jpg\" & buf1 & "_" & buf2 & "_" & buf3 & "_" & buf4 & "_" & buf5 & ".jpg"
         buf1 = Trim(buf1)
 
@@ -334,8 +335,8 @@ Public Class Form9
             disp_jpg_name_new = disp_jpg_name1
         End If
 
-        ' When both files exist the trimmed name wins; when neither exists disp_jpg_name_new keeps
-        ' its previous value.
+        ' When both files exist the trimmed name wins; when neither exists disp_jpg_name_new is
+        ' empty and no card is shown.
         If System.IO.File.Exists(disp_jpg_name2) Then
             disp_jpg_name_new = disp_jpg_name2
         End If
@@ -345,12 +346,13 @@ Public Class Form9
 
         '.jpgが有るかを調べ、
         If System.IO.File.Exists(disp_jpg_name_new) Then
-            With PictureBox1
-                ' A copy of the loaded jpg: Mono does not draw the jpg's own 24-bit image in an AutoSize
-                ' box once the form is shown.
-                .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = New Bitmap(Image.FromFile(disp_jpg_name_new.Replace("\", "/")))
-            End With
+            ' A copy of the loaded jpg: Mono does not draw the jpg's own 24-bit image in an AutoSize
+            ' box once the form is shown. The loaded jpg and the image shown before are released.
+            Using img As Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
+                Form17.sChangeImage(PictureBox1, New Bitmap(img))
+            End Using
+        Else
+            Form17.sChangeImage(PictureBox1)
         End If
     End Sub
     Private Sub DGVClear(ByVal dgv As DataGridView)
@@ -555,10 +557,9 @@ Public Class Form9
 
         '.jpgが有るかを調べ、
         If System.IO.File.Exists(disp_jpg_name_new) Then
-            With PictureBox1
-                .SizeMode = PictureBoxSizeMode.AutoSize
-                .Image = New Bitmap(Image.FromFile(disp_jpg_name_new.Replace("\", "/")))
-            End With
+            Using img As Image = Image.FromFile(disp_jpg_name_new.Replace("\", "/"))
+                Form17.sChangeImage(PictureBox1, New Bitmap(img))
+            End Using
         End If
     End Sub
 

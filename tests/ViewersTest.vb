@@ -37,6 +37,30 @@ Public Class ViewersTest
         Return shown
     End Function
 
+    ''' <summary>
+    ''' Whether img was released (a disposed image has no size).
+    ''' </summary>
+    Private Shared Function Released(ByVal img As Image) As Boolean
+        Try
+            Return img.Width < 0
+        Catch ex As ArgumentException
+            Return True
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Clicks DL1ABC's row after its card file was removed; returns the title, whether the picture
+    ''' box is empty and whether the image shown before was released.
+    ''' </summary>
+    Private Shared Function ClickRowWithoutCard(ByVal dir As String, ByVal grid As DataGridView, ByVal pb As PictureBox, ByVal f As Form) As Tuple(Of String, Boolean, Boolean)
+        Dim shownBefore As Image = pb.Image
+        For Each jpg In Directory.GetFiles(Path.Combine(dir, "JA1TEST", "jpg"), "DL1ABC_*.jpg")
+            File.Delete(jpg)
+        Next
+        ClickCell(grid, 1, Enumerable.Range(0, grid.Rows.Count).First(Function(r) CStr(grid.Item(1, r).Value).Trim = "DL1ABC"))
+        Return Tuple.Create(f.Text, pb.Image Is Nothing, Released(shownBefore))
+    End Function
+
     <Fact>
     Public Sub ImageViewerSplitsTheSavedCardsIntoJaAndDxAndShowsThem()
         Dim dir As String = SavedCards()
@@ -44,6 +68,9 @@ Public Class ViewersTest
         Dim clicked As String = Nothing
         Dim shown, shownBelow As Boolean
         Dim lastJa As String = Nothing
+        Dim noCard, noCardBelow As Tuple(Of String, Boolean, Boolean)
+        Dim lastJaBelow As String = Nothing
+        Dim shownLastBelow As Boolean
         Ui.Run(dir, Sub()
                         WhenShown(Of Form9)(Sub(f9)
                                                 counts = {f9.Label3.Text, f9.Label4.Text, f9.Label5.Text}
@@ -52,6 +79,7 @@ Public Class ViewersTest
                                                 ClickCell(f9.DataGridView2, 1, row)
                                                 clicked = f9.Text
                                                 shown = CardShown(f9.PictureBox1)
+                                                noCard = ClickRowWithoutCard(dir, f9.DataGridView2, f9.PictureBox1, f9)
                                                 ' The JA のみ slideshow ends on the last JA card.
                                                 f9.RadioButton2.Checked = True
                                                 f9.NumericUpDown1.Value = 1
@@ -67,6 +95,15 @@ Public Class ViewersTest
                         WhenShown(Of Form17)(Sub(f17)
                                                  ClickCell(f17.DataGridView2, 1, 0)
                                                  shownBelow = CardShown(f17.PictureBox1)
+                                                 noCardBelow = ClickRowWithoutCard(dir, f17.DataGridView2, f17.PictureBox1, f17)
+                                                 ' The JA のみ slideshow below ends on the portable call's card.
+                                                 f17.RadioButton2.Checked = True
+                                                 f17.NumericUpDown1.Value = 1
+                                                 f17.Button1.PerformClick()
+                                                 WaitFor(Function() f17.Label2.Text.Contains("最終"))
+                                                 f17.Button2.PerformClick()
+                                                 lastJaBelow = f17.Text
+                                                 shownLastBelow = CardShown(f17.PictureBox1)
                                                  f17.Close()
                                              End Sub)
                         f1.DispJPGShitaToolStripMenuItem.PerformClick()
@@ -77,5 +114,14 @@ Public Class ViewersTest
         Assert.True(shown)
         Assert.True(shownBelow)
         Assert.Equal("JA1ABC-1_2023_08_07_1240_40M_FT8.jpg", lastJa)
+        ' A row without its card shows neither the card nor the name of the row clicked before,
+        ' and the image shown before is released.
+        For Each result In {noCard, noCardBelow}
+            Assert.False(result.Item1.EndsWith(".jpg"), result.Item1)
+            Assert.True(result.Item2)
+            Assert.True(result.Item3)
+        Next
+        Assert.EndsWith("JA1ABC-1_2023_08_07_1240_40M_FT8.jpg", lastJaBelow)
+        Assert.True(shownLastBelow)
     End Sub
 End Class
