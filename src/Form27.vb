@@ -72,7 +72,9 @@ Public Class Form27
             Dim files() As String = System.IO.Directory.GetFiles(folderPath_eQSL2thw, "*.jpg")    'ここの"*.jpg"の記述でファイルの種類を指定
             For Each fname In files
                 ' This strips the folder prefix so the lists hold bare names. The copy and the
-                ' preview rebuild full paths from them.
+                ' preview rebuild full paths from them. The path is rebuilt from the same string
+                ' first (Mono's GetFiles puts a "/" before the name).
+                fname = folderPath_eQSL2thw & Path.GetFileName(fname)
                 fname = Replace(fname, folderPath_eQSL2thw, "")
                 ' Only names containing a hyphen are listed, but every JPEG is counted, so Label1
                 ' shows hyphenated against total, such as "3 / 10".
@@ -121,6 +123,7 @@ Public Class Form27
         If folderPath_eQSL2thw.Length > 1 Then
             Dim files() As String = System.IO.Directory.GetFiles(folderPath_eQSL2thw, "*.jpg")    'ここの"*.jpg"の記述でファイルの種類を指定
             For Each fname In files
+                fname = folderPath_eQSL2thw & Path.GetFileName(fname)
                 fname = Replace(fname, folderPath_eQSL2thw, "")
                 ListBox3.Items.Add(fname)
                 new_name_jpg_ary.Add(fname)
@@ -133,7 +136,10 @@ Public Class Form27
         tmp1 = ListBox1.SelectedItem
         jpg_filename = folderPath_eQSL2thw & "\" & tmp1
         Get_jpg_size_sub()
-        Dim objBMP As New Bitmap(jpg_filename)
+        Dim objBMP As Bitmap
+        Using img As Image = Image.FromFile(jpg_filename.Replace("\", "/"))
+            objBMP = New Bitmap(img)
+        End Using
         ' The scale is 528 × 0.64 ≈ 338 divided by the source width, so every preview is about 338
         ' px wide and fits the 341 px box. For example, a 1024 px wide image gives about 0.33, and
         ' its height shrinks by the same ratio.
@@ -148,7 +154,11 @@ Public Class Form27
         tmp3 = ListBox3.SelectedItem
         jpg_filename = strPath_set & login_ID_ & "\jpg_After_renaming\" & tmp3
         Get_jpg_size_sub()
-        Dim objBMP As New Bitmap(jpg_filename)
+        ' A copy, so the file stays free for the next rename to overwrite.
+        Dim objBMP As Bitmap
+        Using img As Image = Image.FromFile(jpg_filename.Replace("\", "/"))
+            objBMP = New Bitmap(img)
+        End Using
         Dim wariai As Single = (528 / ImgWidth) * 0.64
         With PictureBox3
             .Size = New Size(objBMP.Width * wariai, objBMP.Height * wariai)
@@ -158,9 +168,11 @@ Public Class Form27
     End Sub
     Private Sub Get_jpg_size_sub()
         tmp = jpg_filename
-        ' The width must be known before the scale is computed.
-        ImgWidth = System.Drawing.Image.FromFile(tmp.Replace("\", "/")).Width
-        ImgHeight = System.Drawing.Image.FromFile(tmp.Replace("\", "/")).Height
+        ' The width must be known before the scale is computed. The image is released at once.
+        Using img As Image = System.Drawing.Image.FromFile(tmp.Replace("\", "/"))
+            ImgWidth = img.Width
+            ImgHeight = img.Height
+        End Using
     End Sub
     Private Sub load_posi_Form()
         Dim TextFileName As String
@@ -205,11 +217,14 @@ Public Class Form27
         Me.Close()
     End Sub
     Private Sub ListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
+        ' Clearing the list on Activated or after a rename leaves no item selected.
+        If ListBox1.SelectedItem Is Nothing Then Exit Sub
         ListBox_fp = 1
         Disp_jpg_sub_1()
     End Sub
 
     Private Sub ListBox3_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox3.SelectedIndexChanged
+        If ListBox3.SelectedItem Is Nothing Then Exit Sub
         ListBox_fp = 3
         Disp_jpg_sub_3()
     End Sub

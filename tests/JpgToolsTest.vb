@@ -83,4 +83,33 @@ Public Class JpgToolsTest
         Assert.Equal("card1", File.ReadAllText(Path.Combine(target, "W1AW___.jpg")))
         Assert.Equal("already there", File.ReadAllText(Path.Combine(target, "JA1ABC_1.jpg")))
     End Sub
+
+    <Fact>
+    Public Sub Form27CopiesDashedNamesAgainWhileACopyIsPreviewed()
+        Dim jpg As String = Nothing
+        Dim dir As String = Setup(jpg)
+        Using bmp As New Bitmap(40, 30)
+            bmp.Save(Path.Combine(jpg, "JA1ABC-1_2023_09_02_1115_40M_SSB.jpg"), Imaging.ImageFormat.Jpeg)
+        End Using
+        Dim renamed As String() = Nothing
+        Dim previewed As Boolean
+        WithForm1(dir, Sub(f1)
+                           WhenShown(Of Form27)(Sub(f27)
+                                                    Activated(f27)
+                                                    f27.RenameJPGToolStripMenuItem.PerformClick()
+                                                    ' Both lists previewed; the copy is made again, and the form is activated again.
+                                                    f27.ListBox1.SelectedIndex = 0
+                                                    f27.ListBox3.SelectedIndex = 0
+                                                    previewed = f27.PictureBox1.Image IsNot Nothing AndAlso f27.PictureBox3.Image IsNot Nothing
+                                                    f27.RenameJPGToolStripMenuItem.PerformClick()
+                                                    Activated(f27)
+                                                    renamed = f27.ListBox3.Items.Cast(Of String).ToArray
+                                                    f27.BackToolStripMenuItem.PerformClick()
+                                                End Sub)
+                           f1.ChangeNameJPGToolStripMenuItem.PerformClick()
+                       End Sub)
+        Assert.True(previewed)
+        Assert.Equal({"JA1ABC_1_2023_09_02_1115_40M_SSB.jpg"}, renamed)
+        Assert.True(File.Exists(Path.Combine(dir, "JA1TEST", "jpg_After_renaming", "JA1ABC_1_2023_09_02_1115_40M_SSB.jpg")))
+    End Sub
 End Class
