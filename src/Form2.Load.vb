@@ -46,10 +46,10 @@ Partial Public Class Form2
 						tmp1 = Trim(tmp_str(0))
 						tmp2 = Trim(tmp_str(1))
 						tmp3 = Trim(tmp_str(2))
-						' Paths contain a drive colon, so fields 3 and 4 are rejoined. For
-						' example, "ID:pw:x:C:\Log\Hamlog.hdb" gives "C:\Log\Hamlog.hdb". A line
-						' with fewer than five fields throws and goes to the Catch.
-						tmp4 = Trim(tmp_str(3) + ":" + tmp_str(4))
+						' The path is the rest of the line after the third ":", with or without a
+						' drive colon. For example, "ID:pw:x:C:\Log\Hamlog.hdb" gives
+						' "C:\Log\Hamlog.hdb".
+						tmp4 = Trim(String.Join(":", tmp_str, 3, tmp_str.Length - 3))
 
 
 						' The comparison is case-sensitive against the trimmed ComboBox text, and
@@ -248,9 +248,8 @@ Partial Public Class Form2
 					SourceFile = strPath_set + login_ID_ & "\" & "Archive\" & login_ID_ & "_Archive.csv"
 					If System.IO.File.Exists(SourceFile) Then
 						PrintLine(fileNo30, SourceFile & "　があります。")
-						' The destination root is strPath_htm_jpg while the processing name uses
-						' strPath_set. They name the same file only when both roots are equal.
-						DestinationFile = strPath_htm_jpg & login_ID_ & "\" & "Archive\new_add_Archive.csv"
+						' The copy is the processing file named above.
+						DestinationFile = shori_Archive_csv2_filename
 
 						' Overwrite is on, so any existing new_add_Archive.csv is replaced.
 						System.IO.File.Copy(SourceFile, DestinationFile, True)

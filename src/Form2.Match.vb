@@ -436,6 +436,7 @@ Partial Public Class Form2
             PrintLine(fileNo30, "Form2.vb_Button14_sub()" & vbCrLf & ex.Message)
             MessageBox.Show("Form2.vb_Button14_1_sub()" & vbCrLf & ex.Message)
             Application.Exit()
+            End
         End Try
     End Sub
 

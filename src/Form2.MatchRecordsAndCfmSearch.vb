@@ -249,7 +249,7 @@ Partial Public Class Form2
                     DataGridView1.Rows(ffpp + 1).Cells(17).Value = buf4
                     DataGridView1.Item(17, ffpp + 1).Style.BackColor = Color.LightBlue
                 End If
-                If CheckBox2_flag = 0 Then
+                If CheckBox2_flag = 0 And ffpp > 1 Then
                     ' Keeps two rows visible above the matched row.
                     DataGridView1.FirstDisplayedScrollingRowIndex = ffpp - 2
                     DataGridView1.Refresh()

@@ -142,14 +142,14 @@ Partial Public Class Form60
                 For i = 0 To .RowCount - 1
                     MyLine = ""
                     For j = 0 To .Columns.Count - 1
-                        ' Each cell has its double quotes removed and is trimmed. Nothing is
-                        ' quoted on output, so a cell containing a comma would be read back as
-                        ' extra fields.
+                        ' Each cell has its double quotes removed and is trimmed. A cell
+                        ' containing a comma is quoted, so it is read back as one field.
                         MyStr = .Item(j, i).Value.ToString()
                         If 0 <= MyStr.IndexOf(""""c) Then
                             MyStr = MyStr.Replace(""""c, "")
                             MyStr = Trim(MyStr)
                         End If
+                        If MyStr.Contains(",") Then MyStr = """" & Trim(MyStr) & """"
                         If j = DataGridView1.Columns.Count - 1 Then
                             MyStr = Trim(MyStr)
                             MyFldSplit = Trim(MyFldSplit)

@@ -24,6 +24,7 @@ Public Class Form2Test
         Dim texts As New List(Of String)
         Dim updateRows As Integer = -1
         Dim noteInFront As Boolean
+        Dim markShown As String = Nothing
         Ui.Run(dir, Sub()
                         AnswerMessageBoxes(DialogResult.Yes, texts)
                         WhenShown(Of Form2)(Sub(f2)
@@ -46,6 +47,14 @@ Public Class Form2Test
                                                                      End Sub)
                                                 f2.EditToolStripMenuItem.PerformClick()
                                                 f2.Button1.PerformClick()
+                                                ' ＱＳＬ受領マークの編集: a New mark typed with a comma is saved, and the table shown again.
+                                                WhenShown(Of Form60)(Sub(f60)
+                                                                         f60.DataGridView1.Item(2, 0).Value = "E,F"
+                                                                         f60.SAVEToolStripMenuItem.PerformClick()
+                                                                         markShown = CStr(f60.DataGridView1.Item(2, 0).Value)
+                                                                         f60.Close()
+                                                                     End Sub)
+                                                f2.EditQSLRcvdMarkcsvToolStripMenuItem.PerformClick()
                                                 f2.BackToolStripMenuItem.PerformClick()
                                             End Sub)
                         Dim f1 = Global.eQSL2Thw.My.MyProject.Forms.Form1
@@ -73,6 +82,8 @@ Public Class Form2Test
         Assert.Single(Directory.GetFiles(Path.Combine(id, "Backup")))
         Dim check = File.ReadAllLines(Path.Combine(id, "Match_NG_Archive_csv2_Check.txt"))
         Assert.Contains(check, Function(l) l.StartsWith("# K1ABC") AndAlso l.EndsWith("# QSL via bureau"))
+        Assert.Equal("-,CFM,""E,F""", File.ReadAllLines(Path.Combine(dir, "QSL_Rcvd_Mark.csv"))(1))
+        Assert.Equal("  E,F", markShown)
     End Sub
 
     <Fact>
@@ -88,6 +99,8 @@ Public Class Form2Test
         File.WriteAllLines(Path.Combine(dir, "JA1TEST", "Archive", "JA1TEST_Archive.csv"),
                            calls.Select(Function(c, n) Strings.Right("      " & (n + 1), 6) & "," & c & ",2023-08-06," & If(n = 39, "06:10", "09:10") & ",20M,FT8,United States,-10,,Y,,,"))
         File.WriteAllLines(Path.Combine(dir, "QSL_Rcvd_Mark.csv"), {"Old,CFM,New", "-,CFM,E"})
+        ' The legacy login file, with another operator's log path that has no drive letter.
+        File.WriteAllLines(Path.Combine(dir, "LogIn_ID.ini"), {"JA9ZZZ:pw:x:/home/ja9zzz/Hamlog.hdb"})
         Dim shown As Boolean
         Ui.Run(dir, Sub()
                         AnswerMessageBoxes(DialogResult.Yes, New List(Of String))
