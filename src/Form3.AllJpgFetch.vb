@@ -429,11 +429,9 @@ Line_10:
                                     PrintLine(fileNo30, "              fileName2 : " & fileName2 & "　無し")
                                 End If
 
-                                ' The htm is opened even when the download failed. If the file is
-                                ' missing, this throws and the Catch ends the program.
-                                Dim sr7 As StreamReader = New StreamReader(fileName2, System.Text.Encoding.Default)
-
+                                ' The htm is read only when its download succeeded.
                                 If ret = 0 Then
+                                    Dim sr7 As StreamReader = New StreamReader(fileName2, System.Text.Encoding.Default)
                                     While sr7.Peek <> -1
                                         tmp = sr7.ReadLine()
 
@@ -479,8 +477,8 @@ Line_10:
 
                                         Application.DoEvents()
                                     End While
+                                    sr7.Close() ' ファイルクローズ
                                 End If
-                                sr7.Close() ' ファイルクローズ
 
                             End If
 

@@ -104,9 +104,9 @@ Partial Public Class Form3
                                 PrintLine(fileNo30, "              fileName2 : " & fileName2 & "　無し")
                             End If
 
-                            Using sr2 = New StreamReader(fileName2, System.Text.Encoding.Default)
+                            If ret = 0 Then
 
-                                If ret = 0 Then
+                                Using sr2 = New StreamReader(fileName2, System.Text.Encoding.Default)
 
                                     While sr2.Peek <> -1
                                         tmp = sr2.ReadLine()
@@ -151,9 +151,9 @@ Partial Public Class Form3
 
                                     sr2.Close()
 
-                                End If
+                                End Using
 
-                            End Using
+                            End If
 
                         End If
 
@@ -397,7 +397,7 @@ Partial Public Class Form3
                                                             ''*** MFSK16 FT4 かの判定 END
 
                                                             DataGridView2.Refresh()
-                                                            Archive_all_csv_ary(jpg_fp - 1, 11) = "*"
+                                                            Archive_all_csv_ary(Val(buf0) - 1, 11) = "*"
 
                                                             Thread.Sleep(1000)
                                                             Application.DoEvents()

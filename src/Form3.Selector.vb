@@ -444,9 +444,11 @@ Partial Public Class Form3
                     buf = sr.ReadLine
                     tmp0 = Split(buf, ",")
                     Dim j As Integer
-                    For j = 0 To UBound(tmp0)
-                        dt.Columns.Add(tmp0(j), System.Type.GetType("System.String"))
+                    ' Columns are added once, unnamed (the headers are hidden); each line is a row.
+                    For j = dt.Columns.Count To UBound(tmp0)
+                        dt.Columns.Add("", System.Type.GetType("System.String"))
                     Next
+                    dt.Rows.Add(tmp0)
                 End While
             End Using
 
@@ -499,7 +501,7 @@ Partial Public Class Form3
             ' Both count fields come from column 2, so each month is stored as fully got; e.g.
             ' "2015_03,12,15" becomes "2015_03,15,15", and next time only a count other than 15
             ' marks the month as changed.
-            For now_a As Integer = 0 To year_month_ary_rec
+            For now_a As Integer = 0 To fp - 1
 
                 buf1 = year_month_ary_new(now_a, 0)
                 buf2 = year_month_ary_new(now_a, 2)

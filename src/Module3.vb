@@ -29,8 +29,8 @@ Module Module3
 
     ''' <summary>
     ''' Probes run in a fixed order and the first JUDGEFIX wins. Only a JIS escape, a UTF-16 FF FE
-    ''' mark or a UTF-8 EF BB BF mark can produce it. bytCode must not be Nothing, and an empty
-    ''' array makes every divisor zero.
+    ''' mark or a UTF-8 EF BB BF mark can produce it. bytCode must not be Nothing. An empty
+    ''' array, which no probe can score, is SJIS.
     ''' </summary>
     Function JudgeCode(ByRef bytCode() As Byte) As String
 
@@ -38,6 +38,7 @@ Module Module3
         Dim Code As String
 
         Code = "SJIS"
+        If UBound(bytCode) < 0 Then Return Code
         lRstJIS = JudgeJIS(bytCode, True)
         System.Diagnostics.Trace.WriteLine("JIS :" & lRstJIS)
 
