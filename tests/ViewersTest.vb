@@ -68,7 +68,8 @@ Public Class ViewersTest
         Dim clicked As String = Nothing
         Dim shown, shownBelow As Boolean
         Dim lastJa As String = Nothing
-        Dim noCard, noCardBelow As Tuple(Of String, Boolean, Boolean)
+        Dim noCard As Tuple(Of String, Boolean, Boolean) = Nothing
+        Dim noCardBelow As Tuple(Of String, Boolean, Boolean) = Nothing
         Dim lastJaBelow As String = Nothing
         Dim shownLastBelow As Boolean
         Ui.Run(dir, Sub()
