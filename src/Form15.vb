@@ -1,4 +1,4 @@
-﻿Imports System.IO
+Imports System.IO
 
 ''' <summary>
 ''' Drives the eQSL pages in WebBrowser1 step by step. It splits an ADIF file into records with and
